@@ -1,0 +1,23 @@
+Namespace DataGridRowHeaderText
+
+Partial Public Class MyDataGrid
+    Inherits System.Windows.Forms.DataGrid
+
+    Private components As System.ComponentModel.IContainer
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+
+End Class
+End Namespace
