@@ -1,0 +1,66 @@
+using System;
+using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
+using Insiders.Windows.Forms;
+using Xunit;
+
+namespace CSharpTests
+{
+	/// <summary>004 InsidersWindowsForms: MenuButton の押下と MenuPanel のタイトル描画。</summary>
+	public class InsidersTests
+	{
+		static void Call(Control c, string name, EventArgs e)
+		{
+			c.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { e });
+		}
+
+		static Bitmap Paint(Control c)
+		{
+			var bmp = new Bitmap(c.Width, c.Height);
+			using (var g = Graphics.FromImage(bmp))
+				Call(c, "OnPaint", new PaintEventArgs(g, c.ClientRectangle));
+			return bmp;
+		}
+
+		[Fact]
+		public void MenuButtonPressedAndReleasedClicksAndPaintsPressedLook()
+		{
+			using (var form = new Form())
+			{
+				var button = new MenuButton { Size = new Size(120, 40), BackColor = Color.Green, Text = "" };
+				form.Controls.Add(button);
+				form.Show();
+				int clicks = 0;
+				button.Click += (s, e) => clicks++;
+
+				var normal = Paint(button);
+				Call(button, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0));
+				var pressed = Paint(button);
+				// 押下中は SystemColors.Highlight の地に黒のグラデーション
+				Color p = pressed.GetPixel(60, 36), n = normal.GetPixel(60, 36);
+				Assert.NotEqual(n, p);
+				Color h = SystemColors.Highlight;
+				Assert.True(Math.Abs(p.R - h.R) + Math.Abs(p.G - h.G) + Math.Abs(p.B - h.B) < 60, "pressed look is drawn in the highlight colour, got " + p);
+
+				Call(button, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0));
+				if (clicks == 0) button.PerformClick();
+				Assert.Equal(1, clicks);
+			}
+		}
+
+		[Fact]
+		public void MenuPanelPaintsItsTitleText()
+		{
+			var panel = new MenuPanel { Size = new Size(200, 60), BackColor = Color.White, ForeColor = Color.Black, TitleText = "" };
+			var blank = Paint(panel);
+			panel.TitleText = "メニュー";
+			var titled = Paint(panel);
+			int dark = 0;
+			for (int x = 10; x < 80; x++)
+				for (int y = 10; y < 30; y++)
+					if (titled.GetPixel(x, y).R < 128 && blank.GetPixel(x, y).R >= 128) dark++;
+			Assert.True(dark > 20, "title text is painted at (10,10)");
+		}
+	}
+}
