@@ -4,6 +4,10 @@ set -e
 cd "$(dirname "$0")"
 . ./env.sh
 dotnet build Library.sln -nologo -v q -clp:ErrorsOnly
+# テスト用の SQL Server 代替を空いたポートで、新しいデータフォルダで起動する
+SQLDATA="$(mktemp -d)"
+export LIBRARY_SQL_PORT="$(stubs/SqlServer/run.sh start 0 "$SQLDATA")"
+trap 'stubs/SqlServer/run.sh stop "$SQLDATA"; rm -rf "$SQLDATA"' EXIT
 RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: //')xunit.runner.console/2.9.3/tools/net472"
 cp "$RUNNER"/*.dll "$RUNNER"/xunit.console.exe* tests/bin/
 set +e

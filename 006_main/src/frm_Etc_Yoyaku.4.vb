@@ -240,7 +240,7 @@ Partial Public Class frm_Etc_Yoyaku
         'リストの設定
         LV_User.FullRowSelect = True
         LV_User.GridLines = True
-        LV_User.Sorting = SortOrder.None
+        LV_User.Sorting = System.Windows.Forms.SortOrder.None
         LV_User.View = View.Details
         '列の追加
         columnGakka = New ColumnHeader                              '学科
