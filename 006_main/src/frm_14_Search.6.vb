@@ -146,7 +146,7 @@ Partial Public Class frm_14_Search
         sSelect = sSelect & "LEFT JOIN Ｔ＿個人別読書実績 ON Ｔ＿図書.ID = Ｔ＿個人別読書実績.登録番号 " & vbCrLf
 
         If sWhere.Trim() <> "" Then
-            sSelect = sSelect & "WHERE " & sWhere & " AND T＿図書.不明図書フラグ=0 AND T＿図書.除籍フラグ=0 "
+            sSelect = sSelect & "WHERE (" & sWhere & ") AND T＿図書.不明図書フラグ=0 AND T＿図書.除籍フラグ=0 "
         Else
             sSelect = sSelect & "WHERE T＿図書.不明図書フラグ=0 AND T＿図書.除籍フラグ=0 "
         End If

@@ -150,6 +150,10 @@ Partial Public Class frm_Etc_Yoyaku
 
         Connection = Cn.ConnectionString
 
+        ' 利用者番号 (txt_Code) のチェックデジットの扱い
+        Me.CD_FLG = MC.Ctr.GetCD_FLG()
+        Me.CD_FLG2 = MC.Ctr.GetCute_CD_FLG()
+
         ' This early exit skips Local_Msg_Set, the shared-instance registration, CreateStyle1,
         ' YoyakuSearch, the user list and the deadline. Only the reservation grid is restyled and
         ' shown.

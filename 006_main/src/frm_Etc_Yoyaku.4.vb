@@ -121,7 +121,7 @@ Partial Public Class frm_Etc_Yoyaku
         selSql = "SELECT Ｔ＿予約.ID, T_貸出.貸出中フラグ, T_貸出.返却年月日 "
         selSql = selSql & "FROM (T_貸出 INNER JOIN Ｔ＿図書 ON T_貸出.登録番号 = Ｔ＿図書.登録番号) INNER JOIN (Ｔ＿予約 INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID) ON Ｔ＿図書.ID = Ｔ＿図書詳細.ID "
         selSql = selSql & "WHERE T_貸出.貸出中フラグ= 0 "
-        selSql = selSql & "AND T_貸出.返却年月日 = #" & Today & "#"
+        selSql = selSql & "AND T_貸出.返却年月日 = '" & Format(Today, "yyyy/MM/dd") & "'"
 
         Try
 
@@ -500,7 +500,7 @@ Partial Public Class frm_Etc_Yoyaku
 
             If lbl_BookCode1.Text.Trim <> "" Then
                 txt_Code.Focus()
-                SendKeys.Send(13)
+                SendKeys.Send("{ENTER}")
             Else
                 but_BookSearch.Focus()
             End If

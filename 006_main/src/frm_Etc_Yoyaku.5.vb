@@ -163,11 +163,26 @@ Partial Public Class frm_Etc_Yoyaku
     End Sub
 
     ''' <summary>
-    ''' 予約帳に選んだ利用者の予約を出し、表示中の本の予約に選択の印をつける
+    ''' 表示中の本を選んだ利用者で予約し(Ｔ＿予約)、予約帳にその利用者の予約を出して、この本の予約に選択の印をつける
     ''' </summary>
+    ''' <remarks>すでに予約している本は重ねて予約しない。予約可能冊数(Seigen)まで予約している利用者は断る。</remarks>
     Private Sub YoyakuUserSerch()
+        Dim iSeigen As Integer
+
         If Not IsNumeric(txt_Code.Text) Then
             Exit Sub
+        End If
+        If Me.Id <> 0 AndAlso YoyakuSumi() = False Then
+            iSeigen = Seigen()
+            If Sassu() >= iSeigen Then
+                If School_Mode = 0 Then
+                    MessageBox.Show("よやくできるのは、" & iSeigen & "さつまでです。", "よやくエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Else
+                    MessageBox.Show("予約できるのは、" & iSeigen & "冊までです。", "予約エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            Else
+                AddYoyaku()
+            End If
         End If
         SetYoyakuData("Ｔ＿予約.生徒番号=@Code", "@Code", CDbl(txt_Code.Text))
         For i As Integer = 0 To Me.tblYoyaku.Rows.Count - 1
@@ -175,6 +190,44 @@ Partial Public Class frm_Etc_Yoyaku
                 Me.tblYoyaku.Rows(i)("選択") = True
             End If
         Next i
+    End Sub
+
+    ''' <summary>
+    ''' 選んだ利用者が表示中の本をもう予約しているか
+    ''' </summary>
+    Private Function YoyakuSumi() As Boolean
+        Dim cn As New SqlConnection(Connection)
+        Dim cm As New SqlCommand("SELECT COUNT(*) FROM Ｔ＿予約 WHERE ID=@ID AND 生徒番号=@Code", cn)
+        Try
+            cm.Parameters.AddWithValue("@ID", Me.Id)
+            cm.Parameters.AddWithValue("@Code", CDbl(txt_Code.Text))
+            cn.Open()
+            Return CInt(cm.ExecuteScalar()) > 0
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Return True
+        Finally
+            cn.Close()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' 表示中の本を選んだ利用者の予約として Ｔ＿予約 に書く(予約日は今の日時。予約の順番になる)
+    ''' </summary>
+    Private Sub AddYoyaku()
+        Dim cn As New SqlConnection(Connection)
+        Dim cm As New SqlCommand("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@Date, @ID, @Code)", cn)
+        Try
+            cm.Parameters.Add("@Date", SqlDbType.DateTime).Value = Now
+            cm.Parameters.Add("@ID", SqlDbType.Int).Value = Me.Id
+            cm.Parameters.Add("@Code", SqlDbType.Float).Value = CDbl(txt_Code.Text)
+            cn.Open()
+            cm.ExecuteNonQuery()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        Finally
+            cn.Close()
+        End Try
     End Sub
 
     ''' <summary>
