@@ -120,7 +120,7 @@ Partial Public Class frm_21_Rental
         Dim eGraduation As String
 
         ' With an empty code, or one starting with "F", nothing is checked and the function
-        ' returns Nothing.
+        ' returns True.
         If Len(txt_GuestCode.Text) > 0 Then
             If txt_GuestCode.Text.Substring(0, 1) <> "F" Then
 
@@ -374,7 +374,8 @@ Partial Public Class frm_21_Rental
                 End Try
             End If
         End If
-
+        '利用者がなければ、調べる貸出はない(クラス貸出の F6 もここを通る)
+        Return True
     End Function
     '********************************************************************************************************************
     '説明：返却処理中の一覧表示し、返却処理を行う。

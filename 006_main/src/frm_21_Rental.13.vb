@@ -506,11 +506,12 @@ Partial Public Class frm_21_Rental
         ' DateAdd(型（DateInterval 列挙体）, 足す数, 基準になる日付)
         '---------------------------------------------
         If Me.txt_Simei.Text = "*クラス貸出*" Then
-            ' The due date is counted from the system clock, not from dtp_Now. Assigning Text
-            ' raises dtp_HenkouYotei_ValueChanged when the date changes.
-            dtp_HenkouYotei.Text = Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd")
+            ' The due date is counted from the system clock, not from dtp_Now. Assigning Value
+            ' raises dtp_HenkouYotei_ValueChanged when the date changes. (Value, not Text: Mono's
+            ' DateTimePicker parses Text with the wareki CustomFormat and throws.)
+            dtp_HenkouYotei.Value = CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd"))
         Else                                                'ADD 2005.12.15
-            dtp_HenkouYotei.Text = Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_Stu, Now), "yyyy/MM/dd")          'ADD 2005.12.15
+            dtp_HenkouYotei.Value = CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_Stu, Now), "yyyy/MM/dd"))          'ADD 2005.12.15
         End If
 
         Call Color_Chenge()

@@ -88,6 +88,55 @@ Partial Public Class frm_21_Rental
     Private Sub frm_21_Rental_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'フォームのインスタンス化
         frm_21_RentalInstance = Me
+        InitForm = 1
+
+        'ファンクションキー・Enter はフォームで受ける
+        Me.KeyPreview = True
+
+        'データベース接続
+        Cn.ConnectionString = m_Connection
+        SQL = Cn.CreateCommand
+
+        'チェックデジット・カット器の設定
+        Me.CD_FLG = MC.Ctr.GetCD_FLG()
+        Me.CD_FLG2 = MC.Ctr.GetCute_CD_FLG()
+
+        '表示文言・貸出履歴の表とグリッド・ボタン配置
+        LOCAL_MSG_Set()
+        CreateTable()
+        '履歴は読み取り専用(行の追加なし)。Mono の DataGrid は空の表で追加行を編集しようとして落ちる
+        m_tblRental.DefaultView.AllowNew = False
+        CreateDGStyle()
+        ObjResize()
+        '番号の欄の Enter は履歴へ移らない(移る途中で処理が戻したフォーカスを Mono は履歴へ移し直し、利用者の欄をもう一度確定してしまう)
+        dgHistory.TabStop = False
+        '履歴の欄は編集しない(Mono の DataGrid は現在のセルが変わるたびにセルの編集欄へフォーカスを移す)
+        For Each col As DataGridColumnStyle In dgHistory.TableStyles(0).GridColumnStyles
+            If TypeOf col Is DataGridTextBoxColumn Then CType(col, DataGridTextBoxColumn).TextBox.Enabled = False
+        Next
+
+        '図書館からのお知らせ
+        T_LibraryMessage = GetLibraryMessage()
+        Mssage.Text = T_LibraryMessage
+
+        '貸出日は今日(dtp_Now_ValueChanged が貸出日と返却予定日を表示する)
+        dtp_Now.Value = Today
+
+        '本日貸出冊数・本日返却冊数
+        txt_Rental.Text = Format(GetRentalCntToday(), "#,##0")
+        txt_Return.Text = Format(getReturnDataCount(Nothing), "#,##0")
+
+        '直前取消は貸出・返却の後から
+        btu_Torikesi.Enabled = False
+
+        'メニューのバーコード(F000000002)からは返却、それ以外は貸出で始める
+        Select Case frm_WK
+            Case "henkyaku"
+                keyDownF2()
+            Case Else
+                keyDownF1()
+        End Select
+        InitForm = 0
     End Sub
 
     ''' <summary>

@@ -40,7 +40,7 @@ Partial Public Class frm_21_Rental
         Select Case e.KeyCode
             Case Keys.F1 : keyDownF1()
             Case Keys.F2 : keyDownF2()
-            Case Keys.F3 '何もしない
+            Case Keys.F3 : keyDownF3()
             Case Keys.F4 : keyDownF4()
             Case Keys.F5 : keyDownF5()
             Case Keys.F6 : keyDownF6()

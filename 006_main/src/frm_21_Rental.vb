@@ -76,7 +76,7 @@ Partial Public Class frm_21_Rental
     ''' <summary>
     ''' A VB array bound of 33 gives 34 slots, indexed 0 to 33.
     ''' </summary>
-    Private m_LOCAL_MSG(33) As String
+    Friend m_LOCAL_MSG(33) As String
     Private Flg_Cancel As Integer
     Private Flg_YmdRep As Integer
     Private Flg_Yayakumei As String

@@ -28,6 +28,9 @@ Partial Public Class frm_21_Rental
             Case "btu_Henkyaku"
                 keyDownF2()
 
+            Case "btu_Yoyaku"
+                keyDownF3()
+
             Case "btu_Torikesi"
                 keyDownF4()
 

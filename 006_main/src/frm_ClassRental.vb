@@ -39,6 +39,7 @@ Public Class frm_ClassRental
 					Flg_YmdRep = CInt(M_R.ReadString)
 				End If
 			Loop
+			M_R.Close()
 		End If
 
 		Cn.ConnectionString = MC.Str.GetServerConnection()
@@ -162,11 +163,11 @@ Public Class frm_ClassRental
 				Select Case str_bar
 					Case Is = "F000000001"
 						frm_21_Rental.frm_21_RentalInstance.Cls = 1
-						frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = "貸出中"
+						frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = frm_21_Rental.frm_21_RentalInstance.m_LOCAL_MSG(10)
 						Me.Close()
 					Case Is = "F000000002"
 						frm_21_Rental.frm_21_RentalInstance.Cls = 0
-						frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = "返却中"
+						frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = frm_21_Rental.frm_21_RentalInstance.m_LOCAL_MSG(11)
 						Me.Close()
 				End Select
 				e.Handled = True

@@ -1,0 +1,222 @@
+Imports main
+
+''' <summary>
+''' 006 貸出返却（frm_21_Rental）とクラス選択（frm_ClassRental）：貸出、返却、貸出を断る確認、クラス貸出。
+''' 画面はメニューと同じく基本情報（clsCommon.GetBaseinfo）を渡して開き、利用者・資料の番号を入れて確定の処理を呼ぶ。
+''' SpJrConfig.xml は Mode 0（ひらがなの文言）。
+''' </summary>
+Public Class RentalTests
+    Implements IDisposable
+
+    Private ReadOnly m_Msgs As New List(Of String)
+
+    Public Sub New()
+        MainDb.Reset()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
+
+    ''' <summary>メニューと同じように画面を開く（frm: "kasidasi" / "henkyaku" / ""）</summary>
+    Private Function Open(Optional ByVal frm As String = "") As frm_21_Rental
+        Dim info As BaseInfo = Nothing
+        Call New clsCommon().GetBaseinfo(info, "")
+        Dim f As New frm_21_Rental(info)
+        f.frm = frm
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>番号の欄に入れて Enter（フォームの KeyPress が次の欄へ移し、欄の確定の処理が走る）</summary>
+    Private Sub Scan(ByVal f As Form, ByVal box As String, ByVal code As String)
+        Dim t As TextBox = Ctl(Of TextBox)(f, box)
+        t.Focus()
+        t.Text = code
+        f.GetType().GetMethod("frm_21_Rental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(f, New Object() {f, New KeyPressEventArgs(Chr(13))})
+        Application.DoEvents()
+    End Sub
+
+    Private Sub Guest(ByVal f As Form, ByVal code As String)
+        Scan(f, "txt_GuestCode", code)
+    End Sub
+
+    Private Sub Book(ByVal f As Form, ByVal code As String)
+        Scan(f, "txt_BooksCode", code)
+    End Sub
+
+    Private Function Txt(ByVal f As Form, ByVal name As String) As String
+        Return Ctl(Of Control)(f, name).Text
+    End Function
+
+    Private Function Grid(ByVal f As Form) As DataTable
+        Return CType(Ctl(Of DataGrid)(f, "dgHistory").DataSource, DataTable)
+    End Function
+
+    Private Function OnLoan(ByVal book As Integer) As Object
+        Return MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = @p0 AND 貸出中フラグ = 1", book)
+    End Function
+
+    <Fact>
+    Public Sub Lend_WritesLoanWithDueDateAndShowsIt()
+        Dim f As frm_21_Rental = Open()
+        Assert.Equal("本をかりる", Txt(f, "lbl_Proc"))
+        Assert.Equal("としょかんだより", Txt(f, "Mssage"))
+
+        Guest(f, "1001")
+        Assert.Equal("やまだ　たろう", Txt(f, "txt_Simei"))
+        Book(f, "100001")
+
+        Assert.Equal(D(7), CDate(MainDb.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001 AND 生徒番号 = 1001 AND 貸出中フラグ = 1")).ToString("yyyy/MM/dd"))
+        Assert.Equal(D(0), CDate(MainDb.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001")).ToString("yyyy/MM/dd"))
+        Assert.Equal("100001", CStr(Grid(f).Rows(0)("登録番号")))
+        Assert.Equal("1", Txt(f, "txt_KojinMihenkyaku"))
+        Assert.Equal("1", Txt(f, "txt_Rental"))
+        Assert.Equal("やまだ　たろう さんが はらぺこねこの一週間 かりました。",
+                     Txt(f, "Label1") & " " & Txt(f, "Label2") & " " & Txt(f, "lbl_siryoumei") & " " & Txt(f, "lbl_action"))
+    End Sub
+
+    <Fact>
+    Public Sub Return_ClosesLoanShowsDaysOverReservationAndPreviousYearLoan()
+        MainDb.Lend(100001, 1001, -10, -3)
+        MainDb.Lend(100004, 1002, -2, 5)
+        MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (2, 1101, @p0)", D(-1))
+        Dim f As frm_21_Rental = Open("henkyaku")
+        Assert.Equal("本をかえす", Txt(f, "lbl_Proc"))
+
+        Book(f, "100001")
+        Assert.Equal(0, CInt(OnLoan(100001)))
+        Assert.Equal(D(0), CDate(MainDb.Scalar("SELECT 返却年月日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001")).ToString("yyyy/MM/dd"))
+        Assert.Equal("へんきゃく日オーバー (" & Today.AddDays(-3).ToString("M/d") & ") +3日", Txt(f, "Mssage"))
+        Assert.Equal("かえしました。", Txt(f, "lbl_action"))
+
+        Book(f, "100004")
+        Assert.Equal(0, CInt(OnLoan(100004)))
+        Assert.Equal("予約資料が返却されました。 予約日 " & D(-1) & " 予約者 3年 2組 田中 次郎", Txt(f, "Mssage"))
+
+        MainDb.Exec("/*Kanendo*/ INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (100002, 1002, 1, @p0, @p1)", D(-400), D(-393))
+        Book(f, "100002")                                                            '前年度の貸出の返却
+        Assert.Equal(0, CInt(MainDb.Scalar("/*Kanendo*/ SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 100002")))
+        Assert.Equal("かえしました。", Txt(f, "lbl_action"))
+    End Sub
+
+    <Fact>
+    Public Sub ClassLending_LendsToClassAsStudentZero()
+        Dim f As frm_21_Rental = Open()
+        OnNext(Function(d) TypeOf d Is frm_ClassRental,
+               Sub(d)
+                   Ctl(Of ComboBox)(d, "cmb_Class").SelectedItem = " - 3 年 1 組 "
+                   Click(d, "btn_Find_Click")
+               End Sub)
+        Ctl(Of Button)(f, "btu_Class").PerformClick()
+        Assert.Equal("*クラス貸出*", Txt(f, "txt_Simei"))
+        Assert.Equal("0", Txt(f, "txt_GuestCode"))
+
+        Book(f, "100001")
+        Assert.Equal(1, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 100001 AND 生徒番号 = 0 AND 学年 = 3 AND クラス = '1' AND 貸出中フラグ = 1")))
+        Assert.Equal(D(14), CDate(MainDb.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001")).ToString("yyyy/MM/dd"))
+        Assert.Equal(1, Grid(f).Rows.Count)
+        Assert.Equal("1", Txt(f, "txt_KojinKasidasi"))
+    End Sub
+
+
+    ''' <summary>利用者、資料の順に入れて、メッセージ欄を返す</summary>
+    Private Function Lend(ByVal f As Form, ByVal guestCode As String, ByVal bookCode As String) As String
+        Guest(f, guestCode)
+        Book(f, bookCode)
+        Return Txt(f, "Mssage")
+    End Function
+
+    <Fact>
+    Public Sub Refusals_UnknownOrNonNumericCodesAndBooksNotToLend()
+        MainDb.Exec("UPDATE Ｔ＿図書 SET 不明図書フラグ = 1 WHERE 登録番号 = 100003")
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "9999")
+        Assert.Equal("ばんごうのせいとはいません。", Txt(f, "Mssage"))
+        Guest(f, "12A")
+        Assert.Equal("すうじでにゅうりょくしてください。", Txt(f, "Mssage"))
+
+        Assert.Equal("", Lend(f, "1001", "12A"))
+        Assert.Equal("ばんごうの本はありません。", Lend(f, "1001", "999999"))
+        Assert.Equal("該当する資料がありません。", Txt(f, "lbl_BookName"))
+        For Each code As String In New String() {"100005", "100006", "100003"}     '除籍・帯出禁止・不明
+            Assert.Equal("この本は、かしだすことができません。", Lend(f, "1001", code))
+        Next
+        Assert.Equal(0, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出")))
+    End Sub
+
+    <Fact>
+    Public Sub Refusals_OnLoanReturnedTodayReservedFirstAndOutsideTerms()
+        MainDb.Lend(100001, 1002, -1, 6)
+        MainDb.Lend(100004, 1001, 0, 7, 0)
+        MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (1, 1101, @p0)", D(-1))
+        Dim f As frm_21_Rental = Open()
+        Assert.Equal("先に予約している利用者がいるので、貸出できません。", Lend(f, "1001", "100002"))
+        Assert.Equal("きょうかえした本は、かしだせません。", Lend(f, "1001", "100004"))
+        MainDb.Exec("DELETE FROM Ｔ＿予約")
+        Lend(f, "1001", "100001")                                                   '自動返却して貸す
+        Assert.Equal(1001, CInt(MainDb.Scalar("SELECT 生徒番号 FROM Ｔ＿貸出 WHERE 登録番号 = 100001 AND 貸出中フラグ = 1")))
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET 自動返却貸出 = 0, 集計スタート1 = '2001/04/01', 集計エンド1 = '2002/03/31'")
+        f = Open()
+        Assert.Equal("へんきゃくしょりができていないため、かしだすことができません。", Lend(f, "1002", "100001"))
+        Answer(DialogResult.OK, m_Msgs)
+        Lend(f, "1002", "100002")
+        Assert.Equal("基本ソフトの「クラス別月別集計」の範囲を確認してください。", m_Msgs.Single())
+        Assert.Equal(0, CInt(OnLoan(100002)))
+    End Sub
+
+    <Fact>
+    Public Sub LoanLimit_RefusesStudentsWarnsStaffAndCountsPerMediaType()
+        For Each no As Integer In New Integer() {100001, 100002, 100003}
+            MainDb.Lend(no, 1001, -1, 6)
+        Next
+        MainDb.Lend(100004, 9001, -1, 13)
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET [最大貸出可能冊数(職員）] = 1")
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "1001")
+        Assert.Equal("貸出冊数の制限をこえています。貸し出せません。4冊目", Txt(f, "Mssage"))
+        Guest(f, "9001")
+        Assert.Equal("貸出冊数の制限をこえています。2冊目", Txt(f, "Mssage"))
+        Book(f, "100006")                                                            '職員は帯出禁止も借りられる
+        Assert.Equal(1, CInt(OnLoan(100006)))
+        f.Dispose()
+
+        MainDb.Exec("DELETE FROM Ｔ＿貸出 WHERE 登録番号 IN (100002, 100003)")
+        MainDb.Exec("UPDATE Ｔ＿媒体種別マスタ SET 冊数生徒 = 1")                     '媒体ごとの制限（Mediumcheck）
+        f = Open()
+        Assert.Equal("図書貸出冊数の制限をこえています。貸し出せません。2冊目", Lend(f, "1001", "100002"))
+        Assert.Equal(0, CInt(OnLoan(100002)))
+    End Sub
+
+    <Fact>
+    Public Sub Overdue_WarnsOrRefusesBySettingIncludingPreviousYear()
+        MainDb.Exec("DELETE FROM Ｔ＿メッセージ")
+        MainDb.Lend(100004, 1001, -20, -5)
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "1001")
+        Assert.Equal("きげんをオーバーしている本があります。", Txt(f, "Mssage"))
+        Book(f, "100001")
+        Assert.Equal(1, CInt(OnLoan(100001)))
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET [個人貸出期間フラグ(生徒）] = 3")
+        f = Open()
+        Guest(f, "1001")
+        Assert.Equal("きげんをオーバーしている本があります。かしだせません。", Txt(f, "Mssage"))
+        Assert.Equal("", Txt(f, "txt_GuestCode"))
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET [個人貸出期間フラグ(生徒）] = 2")
+        MainDb.Exec("/*Kanendo*/ INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (100003, 1001, 1, @p0, @p1)", D(-400), D(-393))
+        f = Open()
+        Guest(f, "1001")
+        Assert.Equal("さくねんにかりたままの本があります。かしだせません。", Txt(f, "Mssage"))
+    End Sub
+
+End Class
