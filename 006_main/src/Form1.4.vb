@@ -18,8 +18,8 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Cb_Item As String
 
-        ' 0 means no input box is chosen, so keyboard taps add nothing until a box gets focus,
-        ' even though txt_KeyWord starts out active.
+        ' 0 means no input box is chosen. When the form is shown, txt_KeyWord gets focus and its
+        ' GotFocus sets forcurs to 4, so keyboard taps go to the keyword box from the start.
         forcurs = 0
         Me.ActiveControl = txt_KeyWord
         Me.pl_Keyword.BackColor = Color.Yellow
@@ -236,6 +236,7 @@ Partial Public Class Form1
         Dim da As SqlDataAdapter
         Dim iXMLCount As Integer
         Dim xmlR As XmlTextReader
+        Dim prmWords As New List(Of String)
         iXMLCount = 1
         Try
             '一覧表示用テーブルをクリア
@@ -329,6 +330,8 @@ Partial Public Class Form1
             strSEQL = strSEQL & "FROM (Ｔ＿図書 " & vbCrLf
             strSEQL = strSEQL & "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿図書.ID = Ｔ＿図書詳細.ID) " & vbCrLf
             strSEQL = strSEQL & "INNER JOIN Ｑ＿貸出可能冊数 ON Ｔ＿図書.ID = Ｑ＿貸出可能冊数.ID " & vbCrLf
+            '入力された言葉の条件(言葉は @W0, @W1 … で渡す)
+            strSEQL = strSEQL & SqlWhere(prmWords)
 
             ' Every selected column, every column used in the CASE and every sort key must appear
             ' in this list. A sort key from the settings file that is not listed here makes the
@@ -362,6 +365,9 @@ Partial Public Class Form1
             ' The image folder is sent as a parameter rather than spliced into the SQL text.
             ' AddWithValue takes its type from the String value.
             da.SelectCommand.Parameters.AddWithValue("@ImagePath", ImagePath)
+            For i As Integer = 0 To prmWords.Count - 1
+                da.SelectCommand.Parameters.AddWithValue("@W" & i, prmWords(i))
+            Next
             da.Fill(dtSet, "検索")
             '' テーブルを作成
             Me.tblSearch = dtSet.Tables("検索")
@@ -384,6 +390,57 @@ Partial Public Class Form1
         Me.Grid_Search.SetDataBinding(dtSet, "検索")
 
     End Sub
+
+    '********************************************************************
+    '処理名    ：検索条件作成処理
+    '機能      ：SearchKey(0) の言葉から WHERE 句を作る
+    '返り値　　：WHERE 句(言葉がないときは "")
+    '機能説明　：キーワードは本のどの項目、本のなまえは書名、かいたひとは著者名、本のないようは内容紹介を探す。
+    '           空白で区切った言葉はすべて含むこと。＊はなんでもよい文字。かなの列は半角カタカナにして探す。
+    '           言葉の値は prmWords に入れ、@W0, @W1 … の順で渡す。
+    '********************************************************************
+    Private Function SqlWhere(ByVal prmWords As List(Of String)) As String
+        Dim strWhere As String = ""
+        Dim Koumoku As String() = {"書名", "書名かな", "副書名", "副書名かな", "叢書名等", "叢書名等かな", "著者名", "著者名かな", "出版社", "内容紹介", "件名"}
+
+        strWhere &= Where_Words(Me.SearchKey(0).SearchItemFrom, Koumoku, prmWords)
+        strWhere &= Where_Words(Me.SearchKey(0).Syomei, New String() {"書名", "書名かな", "副書名", "副書名かな"}, prmWords)
+        strWhere &= Where_Words(Me.SearchKey(0).Tyosyamei, New String() {"著者名", "著者名かな"}, prmWords)
+        strWhere &= Where_Words(Me.SearchKey(0).Naiyou, New String() {"内容紹介"}, prmWords)
+
+        If strWhere = "" Then
+            Return ""
+        End If
+        Return "WHERE " & Mid(strWhere, Len(" AND ") + 1) & vbCrLf
+    End Function
+
+    Private Function Where_Words(ByVal strText As String, ByVal Koumoku As String(), ByVal prmWords As List(Of String)) As String
+        Dim strWhere As String = ""
+        Dim strOr As String
+        Dim strWord As String
+
+        If strText Is Nothing Then
+            Return ""
+        End If
+        For Each strWord In strText.Split(New String() {" ", "　"}, StringSplitOptions.RemoveEmptyEntries)
+            strWord = "%" & strWord.Replace("＊", "%") & "%"
+            prmWords.Add(strWord)
+            prmWords.Add(StrConv(StrConv(strWord, VbStrConv.Katakana), VbStrConv.Narrow))
+            strOr = ""
+            For Each strCol As String In Koumoku
+                If strOr <> "" Then
+                    strOr &= " OR "
+                End If
+                If strCol.EndsWith("かな") Then
+                    strOr &= "Ｔ＿図書詳細." & strCol & " LIKE @W" & (prmWords.Count - 1)
+                Else
+                    strOr &= "Ｔ＿図書詳細." & strCol & " LIKE @W" & (prmWords.Count - 2)
+                End If
+            Next
+            strWhere &= " AND (" & strOr & ")"
+        Next
+        Return strWhere
+    End Function
 
     '*****ローカル用　日本語*****
     Private Sub Local_Msg_Set()

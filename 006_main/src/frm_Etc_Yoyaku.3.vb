@@ -361,6 +361,8 @@ Partial Public Class frm_Etc_Yoyaku
         '1通信制対応 2006/11/22 add S -------------------------------------------------------------
         TS.AlternatingBackColor = Color.Lavender
         TS.GridLineColor = Color.SlateGray
+        ' CreateStyle は何度も呼ばれる。Mono は MappingName の空の表スタイルを 2 つ持てないので、前の分を外してから加える
+        Grid_Yoyaku.TableStyles.Clear()
         Grid_Yoyaku.TableStyles.Add(TS)
         '1通信制対応 2006/11/22 add E -------------------------------------------------------------
         Me.Grid_Yoyaku.DataSource = Me.tblYoyaku
@@ -369,8 +371,7 @@ Partial Public Class frm_Etc_Yoyaku
         Me.Grid_Yoyaku.ParentRowsVisible = False              ''親テーブル行の表示　いいえ
         Me.Grid_Yoyaku.GridLineColor = Color.SlateGray
 
-        ' TableStyles(0) is the first style added. Styles added by later CreateStyle calls are not
-        ' touched here.
+        ' TableStyles(0) is the style just added.
         Me.Grid_Yoyaku.TableStyles(0).RowHeaderWidth = 50
 
         ' ソートの禁止

@@ -232,7 +232,8 @@ static class Translator
                 sb.Append(pn);
             }
             else if (t.Kind == Tk.Str) sb.Append('\'').Append(t.Text.Replace("'", "''")).Append('\'');
-            else sb.Append(t.Text);
+            // T-SQL は 0AND のように数のすぐ後ろに語が続いても分けて読む。SQLite は読めないので空白を入れる
+            else { sb.Append(t.Text); if (t.Kind == Tk.Num) sb.Append(' '); }
         }
         st.Sql = sb.ToString();
         result.Add(st);
