@@ -97,7 +97,7 @@ Public Class frm_05_Map
         CreateNo()
         ' 言語切り替えで使用するメッセージを設定するメソッドを呼出す
         Local_Msg_Set()
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        PB_Map.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Bitmap\map_1024.bmp"))
         GetPointData()
         txt_No.Focus()
 
@@ -154,14 +154,14 @@ Public Class frm_05_Map
 
         ' PictureBoxコントロールの表示内容をクリア
         If PB_Map.Image IsNot Nothing Then
-            ' Disposing releases the old bitmap and its file before the same file is loaded again.
+            ' Disposing releases the old bitmap before the same file is loaded again.
             ' Assigning a fresh image repaints the box and wipes the lines drawn on screen.
             PB_Map.Image.Dispose()
             PB_Map.Image = Nothing
         End If
 
         'クリアボタン押下時 再度ロードしないと 点が残るようです
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        PB_Map.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Bitmap\map_1024.bmp"))
     End Sub
 
     ' ********************************************************************************
@@ -478,11 +478,11 @@ Public Class frm_05_Map
         '周の後ろに花火
         If Val(WK_Kaisu) >= 1 Then
             'お祝い画像を表示
-            PB_1.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr1.jpg")
-            PB_2.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_3.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_4.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_5.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
+            PB_1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\Ok_Chr1.jpg"))
+            PB_2.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\Ok_Chr2.jpg"))
+            PB_3.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\Ok_Chr2.jpg"))
+            PB_4.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\Ok_Chr2.jpg"))
+            PB_5.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\Ok_Chr2.jpg"))
 
             ' Starts the blinking handled by Timer1_Tick. Map_clea and Btn_Clear_Click stop it.
             Timer1.Interval = 500
@@ -1217,7 +1217,7 @@ Public Class frm_05_Map
 
         '変更保存
         Try
-            xmldoc.Save(Application.StartupPath() & "\Database\Map_Print.xml ")
+            xmldoc.Save(Application.StartupPath() & "\Database\Map_Print.xml")
         Catch xmlEx As System.Xml.XmlException
             Console.WriteLine(xmlEx.Message)
         End Try
@@ -1252,7 +1252,7 @@ Public Class frm_05_Map
         End If
 
         'クリアボタン押下時 再度ロードしないと 点が残るようです
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        PB_Map.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Bitmap\map_1024.bmp"))
 
     End Sub
 #End Region

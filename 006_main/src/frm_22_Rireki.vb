@@ -377,7 +377,6 @@ Public Class frm_22_Rireki
         dgts.AlternatingBackColor = Color.AliceBlue
         dgts.GridLineColor = Color.SlateGray
         DG_Rireki.DataSource = tblRireki
-        DG_Rireki.TableStyles.Add(dgts)
         DG_Rireki.CaptionVisible = False
         DG_Rireki.ParentRowsVisible = False
         DG_Rireki.GridLineColor = Color.SlateGray
@@ -506,7 +505,6 @@ Public Class frm_22_Rireki
         dgts.AlternatingBackColor = Color.AliceBlue
         dgts.GridLineColor = Color.SlateGray
         DG_Rireki.DataSource = tblRireki
-        DG_Rireki.TableStyles.Add(dgts)
         DG_Rireki.CaptionVisible = False
         DG_Rireki.ParentRowsVisible = False
         DG_Rireki.TableStyles(0).RowHeaderWidth = 25
@@ -1121,6 +1119,7 @@ Public Class frm_22_Rireki
             For Each drv As DataRowView In dv
                 tblRireki.ImportRow(drv.Row)
             Next
+            DG_Rireki.DataSource = Nothing    '付け直してグリッドの行数を表に合わせる（Mono の DataGrid は 0 件から増えた 1 件目で行を作り直さない）
             DG_Rireki.DataSource = tblRireki
         Else
             Me.txt_TourokuNo.Focus()
@@ -1220,7 +1219,7 @@ Public Class frm_22_Rireki
                 End If
                 ' Shown only when a book was found, so the picture appears together with the count
                 ' label.
-                PB_BarcodeLogo1.Image = Image.FromFile(Application.StartupPath & "\images\イエローヘアブチペガサス.bmp")
+                PB_BarcodeLogo1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\イエローヘアブチペガサス.bmp"))
             End If
         End If
     End Sub
@@ -1512,7 +1511,7 @@ Public Class frm_22_Rireki
                 Else
                     LBL.Text = "この資料を借りた人数は、" & Format(tblRireki.Rows.Count, "#,##0") & "人です。"
                 End If
-                PB_BarcodeLogo1.Image = Image.FromFile(Application.StartupPath & "\images\イエローヘアブチペガサス.bmp")
+                PB_BarcodeLogo1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\イエローヘアブチペガサス.bmp"))
             End If
 
         Else
@@ -1577,6 +1576,7 @@ Public Class frm_22_Rireki
                     m_Strubg = XML型TextREAD.ReadString()
                 End If
             End While
+            XML型TextREAD.Close()
         End If
     End Sub
 End Class

@@ -594,9 +594,9 @@ Public Class frm_25_Kojinn
                         Case Else
                             LBL.Text = "あなたが借りた本は、" & Format(tblKojinRireki.Rows.Count, "#,##0") & "冊です。"
                     End Select
-                    ' Image.FromFile throws when the file is missing, so the images folder must
+                    ' File.OpenRead throws when the file is missing, so the images folder must
                     ' sit beside the executable.
-                    PB_BarcodeLogo1.Image = Image.FromFile(Application.StartupPath & "\images\ムツツノブルーマイマイ.bmp")
+                    PB_BarcodeLogo1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\ムツツノブルーマイマイ.bmp"))
                 End If
             End If
 
@@ -660,6 +660,7 @@ Public Class frm_25_Kojinn
                 tblKojinRireki.ImportRow(row.Row)
             Next row
 
+            DG_KojinnRireki.DataSource = Nothing    '付け直してグリッドの行数を表に合わせる（Mono の DataGrid は 0 件から増えた 1 件目で行を作り直さない）
             DG_KojinnRireki.DataSource = tblKojinRireki
         Else
             txt_SeitoNo.Focus()
@@ -1327,7 +1328,7 @@ Public Class frm_25_Kojinn
                         Case Else
                             LBL.Text = "あなたが借りた本は、" & Format(tblKojinRireki.Rows.Count, "#,##0") & "冊です。"
                     End Select
-                    PB_BarcodeLogo1.Image = Image.FromFile(Application.StartupPath & "\images\ムツツノブルーマイマイ.bmp")
+                    PB_BarcodeLogo1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\ムツツノブルーマイマイ.bmp"))
                 End If
             End If
         Else
@@ -1478,7 +1479,7 @@ Public Class frm_25_Kojinn
                     Case Else
                         LBL.Text = "あなたが借りた本は、" & Format(tblKojinRireki.Rows.Count, "#,##0") & "冊です。"
                 End Select
-                PB_BarcodeLogo1.Image = Image.FromFile(Application.StartupPath & "\images\ムツツノブルーマイマイ.bmp")
+                PB_BarcodeLogo1.Image = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\Images\ムツツノブルーマイマイ.bmp"))
 
             End If
         End If
