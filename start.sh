@@ -4,7 +4,7 @@
 set -e
 cd "$(dirname "$0")"
 . ./env.sh
-[ -d bin ] || dotnet build Library.sln -nologo -v q -clp:ErrorsOnly
+dotnet build Library.sln -nologo -v q -clp:ErrorsOnly >/dev/null
 if [ "$1" = "config" ]; then
   exec mono bin/prjSPJrConfig.exe
 fi
