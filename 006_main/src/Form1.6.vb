@@ -1,27 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "レコード定義"
-
-    ''' <summary>
-    ''' 検索条件１件(frm_14_Search.Rec_Search と同じ形)
-    ''' </summary>
-    Friend Structure Rec_Search
-        Dim SearchItemName As String     '検索急フィールド 
-        Dim SearchItemFrom As String     '検索急条件   From 
-        Dim SearchItemTo As String     '検索急条件   To 
-        Dim SearchItemJoin As String     'AndOR 演算子 
-
-        Dim Syomei As String
-        Dim Tyosyamei As String
-        Dim Sousyomei As String
-        Dim Bunrui As String
-        Dim Naiyou As String
-        Dim Hokan As String
-    End Structure
-
-#End Region
-
     ''' <summary>
     ''' 並替えのコンボボックスに並替えの項目を入れる
     ''' </summary>

@@ -120,7 +120,7 @@ Partial Public Class Form1
     Dim forcurs As Integer
     Dim nMouseForcus As Integer
     '検索時に使用する構造体配列の数を設定
-    Friend SearchKey(8) As Rec_Search
+    Friend SearchKey(8) As frm_14_Search.Rec_Search
 
     Private Connection As String
 
