@@ -97,6 +97,14 @@ Partial Public Class frm_21_Rental
         Mssage.Text = ("")
     End Sub
 
+    ''' <summary>
+    ''' バーコードのファンクションキーを、この処理が終わってからフォームの KeyDown へ送る。
+    ''' (SendKeys は Mono ではアクティブなウィンドウにしか送らず、ウィンドウマネージャーのない X では届かないため)
+    ''' </summary>
+    Private Sub FunctionKey(ByVal key As Keys)
+        BeginInvoke(New KeyEventHandler(AddressOf frm_21_Rental_KeyDown), Me, New KeyEventArgs(key))
+    End Sub
+
     Private Sub txt_GuestCode_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_GuestCode.Validating
 
 
@@ -132,9 +140,9 @@ Partial Public Class frm_21_Rental
             Select Case txt_GuestCode.Text
                 Case "F000000001"
                     FormInfoClear(True)
-                    ' SendKeys.Send does not wait. The key reaches KeyDown after this handler
+                    ' FunctionKey does not wait. The key reaches KeyDown after this handler
                     ' returns, when the text has already been cleared.
-                    SendKeys.Send("{F1}")
+                    FunctionKey(Keys.F1)
 
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
@@ -143,56 +151,56 @@ Partial Public Class frm_21_Rental
                     Exit Sub
                 Case "F000000002"
                     FormInfoClear(True)
-                    SendKeys.Send("{F2}")
+                    FunctionKey(Keys.F2)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000003"
-                    SendKeys.Send("{F3}")
+                    FunctionKey(Keys.F3)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000004"
-                    SendKeys.Send("{F4}")
+                    FunctionKey(Keys.F4)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000005"
-                    SendKeys.Send("{F5}")
+                    FunctionKey(Keys.F5)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000006"
-                    SendKeys.Send("{F6}")
+                    FunctionKey(Keys.F6)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000007"
-                    SendKeys.Send("{F7}")
+                    FunctionKey(Keys.F7)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000008"
-                    SendKeys.Send("{F8}")
+                    FunctionKey(Keys.F8)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000010"
-                    SendKeys.Send("{F10}")
+                    FunctionKey(Keys.F10)
                     txt_GuestCode.Text = ""
                     m_tblRental.Rows.Clear()
                     dgHistory.DataSource = m_tblRental
@@ -381,47 +389,47 @@ Partial Public Class frm_21_Rental
             Select Case txt_BooksCode.Text
                 Case "F000000001"
                     FormInfoClear(True)
-                    SendKeys.Send("{F1}")
+                    FunctionKey(Keys.F1)
                     txt_BooksCode.Text = ""
                     txt_GuestCode.Focus()
                     Exit Sub
                 Case "F000000002"
                     FormInfoClear(True)
-                    SendKeys.Send("{F2}")
+                    FunctionKey(Keys.F2)
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000003"
-                    SendKeys.Send("{F3}")
+                    FunctionKey(Keys.F3)
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000004"
-                    SendKeys.Send("{F4}")
+                    FunctionKey(Keys.F4)
                     txt_BooksCode.Text = ""
                     Exit Sub
                 Case "F000000005"
-                    SendKeys.Send("{F5}")
+                    FunctionKey(Keys.F5)
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000006"
-                    SendKeys.Send("{F6}")
+                    FunctionKey(Keys.F6)
                     txt_BooksCode.Text = ""
                     Exit Sub
                 Case "F000000007"
-                    SendKeys.Send("{F7}")
+                    FunctionKey(Keys.F7)
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000008"
-                    SendKeys.Send("{F8}")
+                    FunctionKey(Keys.F8)
                     txt_BooksCode.Text = ""
                     txt_BooksCode.Focus()
                     Exit Sub
                 Case "F000000010"
                     FormInfoClear(True)
-                    SendKeys.Send("{F10}")
+                    FunctionKey(Keys.F10)
                     txt_BooksCode.Text = ""
                     Exit Sub
             End Select

@@ -24,7 +24,7 @@ Partial Public Class frm_21_Rental
         Select Case txt_AllCode.Text
             Case "F000000001"
                 FormInfoClear(True)
-                SendKeys.Send("{F1}")
+                FunctionKey(Keys.F1)
                 ' Clearing the text here matters: Validated runs right after Validating and stops
                 ' at once on empty text, so a shortcut code is never handled as a borrower or book
                 ' number.
@@ -32,19 +32,19 @@ Partial Public Class frm_21_Rental
                 txt_AllCode.Focus()
             Case "F000000002"
                 FormInfoClear(True)
-                SendKeys.Send("{F2}")
+                FunctionKey(Keys.F2)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000003"
-                SendKeys.Send("{F3}")
+                FunctionKey(Keys.F3)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000004"
-                SendKeys.Send("{F4}")
+                FunctionKey(Keys.F4)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000005"
-                SendKeys.Send("{F5}")
+                FunctionKey(Keys.F5)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000006"
@@ -54,20 +54,20 @@ Partial Public Class frm_21_Rental
                 lbl_Proc.Text = m_LOCAL_MSG(10)
                 lbl_Proc.BackColor = Color.Blue
                 lbl_Proc.ForeColor = Color.White
-                SendKeys.Send("{F6}")
+                FunctionKey(Keys.F6)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000007"
-                SendKeys.Send("{F7}")
+                FunctionKey(Keys.F7)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000008"
-                SendKeys.Send("{F8}")
+                FunctionKey(Keys.F8)
                 txt_AllCode.Text = ""
                 txt_AllCode.Focus()
             Case "F000000010"
                 FormInfoClear(True)
-                SendKeys.Send("{F10}")
+                FunctionKey(Keys.F10)
                 txt_AllCode.Text = ""
         End Select
     End Sub

@@ -20,12 +20,13 @@ Public Class RentalTests
         Next
     End Sub
 
-    ''' <summary>メニューと同じように画面を開く（frm: "kasidasi" / "henkyaku" / ""）</summary>
-    Private Function Open(Optional ByVal frm As String = "") As frm_21_Rental
+    ''' <summary>メニューと同じように画面を開く（frm: "kasidasi" / "henkyaku" / ""、oneBox: 一括入力の欄 Group_Code を出す）</summary>
+    Private Function Open(Optional ByVal frm As String = "", Optional ByVal oneBox As Boolean = False) As frm_21_Rental
         Dim info As BaseInfo = Nothing
         Call New clsCommon().GetBaseinfo(info, "")
         Dim f As New frm_21_Rental(info)
         f.frm = frm
+        Ctl(Of GroupBox)(f, "Group_Code").Visible = oneBox
         f.Show()
         Application.DoEvents()
         Return f
@@ -217,6 +218,160 @@ Public Class RentalTests
         f = Open()
         Guest(f, "1001")
         Assert.Equal("さくねんにかりたままの本があります。かしだせません。", Txt(f, "Mssage"))
+    End Sub
+
+    Private Sub Press(ByVal f As Form, ByVal button As String)
+        Ctl(Of Button)(f, button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Function Due(ByVal book As Integer) As String
+        Return CDate(MainDb.Scalar("SELECT 返却予定日 FROM Ｔ＿貸出 WHERE 登録番号 = @p0", book)).ToString("yyyy/MM/dd")
+    End Function
+
+    <Fact>
+    Public Sub Undo_LastLoanWithItsReservationAndLastReturn()
+        MainDb.Lend(100004, 1002, -2, 5)
+        MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (1, 1001, @p0)", D(-1))
+        Dim f As frm_21_Rental = Open()
+        Lend(f, "1001", "100001")
+        Assert.Equal(0, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿予約")))
+        Press(f, "btu_Torikesi")
+        Assert.Equal("やまだ　たろうさんのかしだしをとりけしました。", Txt(f, "Mssage"))
+        Assert.Equal(0, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 100001")))
+        Assert.Equal(1, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿予約 WHERE ID = 1 AND 生徒番号 = 1001")))
+
+        Press(f, "btu_Henkyaku")
+        Book(f, "100004")
+        Assert.Equal(0, CInt(OnLoan(100004)))
+        Press(f, "btu_Torikesi")
+        Assert.Equal(1, CInt(OnLoan(100004)))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeDueDate_NextLoanTakesChosenDateOrNextOpenDay()
+        MainDb.Exec("INSERT INTO Ｔ＿休館日マスタ (休館日) VALUES (@p0)", D(10))
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "1001")
+        Press(f, "btu_Henkou")
+        Dim dtp As DateTimePicker = Ctl(Of DateTimePicker)(f, "dtp_HenkouYotei")
+        Assert.True(dtp.Visible)
+        dtp.Value = Today.AddDays(10)                                               '休館日なので次の開館日
+        Book(f, "100001")
+        Assert.Equal(D(11), Due(100001))
+    End Sub
+
+    <Fact>
+    Public Sub ProcessingDate_LoanIsDatedOnChosenDay()
+        Dim f As frm_21_Rental = Open()
+        Click(f, "Button1_Click")
+        Application.DoEvents()
+        Ctl(Of DateTimePicker)(f, "dtp_Now").Value = Today.AddDays(-1)
+        Lend(f, "1001", "100001")
+        Assert.Equal(D(-1), CDate(MainDb.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001")).ToString("yyyy/MM/dd"))
+        Assert.Equal(D(6), Due(100001))
+    End Sub
+
+    <Fact>
+    Public Sub HistoryGrid_ExtendsOneLoanAndCancelsAnother()
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET 生徒スタート番号 = 1000, 生徒エンド番号 = 9999, 蔵書スタート番号 = 100000, 蔵書エンド番号 = 199999")
+        MainDb.Lend(100001, 1001, -3, 4)
+        MainDb.Lend(100004, 1001, -1, 6)
+        Dim f As frm_21_Rental = Open(oneBox:=True)                                '延長・取消の欄は一括入力のときだけ
+        Scan(f, "txt_AllCode", "1001")
+        Dim g As DataGrid = Ctl(Of DataGrid)(f, "dgHistory")
+        Dim row As Func(Of Integer, Integer) = Function(no) Grid(f).Rows.IndexOf(Grid(f).Select("登録番号 = '" & no & "'")(0))
+        g.CurrentCell = New DataGridCell(row(100001), 7)
+        Click(f, "dgHistory_Click")
+        Assert.Equal(D(11), Due(100001))
+        Assert.Equal("やまだ　たろうさんのへんきゃく日をのばしました。", Txt(f, "Mssage"))
+        g.CurrentCell = New DataGridCell(row(100004), 8)
+        Click(f, "dgHistory_Click")
+        Assert.Equal(0, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 登録番号 = 100004")))
+        Assert.Equal(1, Grid(f).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Reserve_F3OpensReservationDialogAndComesBack()
+        Dim f As frm_21_Rental = Open()
+        Dim label As String = Nothing
+        OnNext(Function(d) TypeOf d Is frm_Etc_Yoyaku,
+               Sub(d)
+                   label = Ctl(Of Label)(d, "lbl_BookCode").Text
+                   d.Close()
+               End Sub)
+        Press(f, "btu_Yoyaku")
+        Assert.Equal("資料番号", label)
+        Assert.Equal("本をかりる", Txt(f, "lbl_Proc"))
+        Assert.Equal("としょかんだより", Txt(f, "Mssage"))
+    End Sub
+
+    <Fact>
+    Public Sub FindBorrowerByName_FillsStudentAndLends()
+        Dim f As frm_21_Rental = Open()
+        OnNext(Function(d) TypeOf d Is frm_Etc_UserSearch,
+               Sub(d)
+                   Ctl(Of TextBox)(d, "txt_Name").Text = "佐藤"
+                   Click(d, "but_Search_Click")
+                   Click(d, "but_OK_Click")
+               End Sub)
+        Click(f, "btn_Search_Click")
+        Application.DoEvents()
+        Assert.Equal("さとう　はなこ", Txt(f, "txt_Simei"))
+        Book(f, "100001")
+        Assert.Equal(1002, CInt(MainDb.Scalar("SELECT 生徒番号 FROM Ｔ＿貸出 WHERE 登録番号 = 100001 AND 貸出中フラグ = 1")))
+    End Sub
+
+    <Fact>
+    Public Sub Clear_ByF7AndByTimer_CloseByF10()
+        MainDb.Lend(100004, 1001, -1, 6)
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "1001")
+        Assert.Equal(1, Grid(f).Rows.Count)
+        Press(f, "btu_Clear")
+        Assert.Equal("", Txt(f, "txt_Simei"))
+        Assert.Equal(0, Grid(f).Rows.Count)
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET 貸出返却画面クリア時間 = 200")
+        f = Open()
+        Guest(f, "1001")
+        Assert.Equal("やまだ　たろう", Txt(f, "txt_Simei"))
+        Dim till As Date = Now.AddSeconds(2)
+        Do While Now < till AndAlso Txt(f, "txt_Simei") <> ""
+            Application.DoEvents()
+        Loop
+        Assert.Equal("", Txt(f, "txt_Simei"))
+        Press(f, "btu_Close")
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub FunctionBarcodes_SwitchModeAndClose()
+        Dim f As frm_21_Rental = Open()
+        Guest(f, "F000000002")
+        Assert.Equal("本をかえす", Txt(f, "lbl_Proc"))
+        Book(f, "F000000001")
+        Assert.Equal("本をかりる", Txt(f, "lbl_Proc"))
+        Guest(f, "F000000010")
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ClassDialog_ScanF000000002SwitchesToReturn()
+        MainDb.Lend(100001, 1001, -1, 6)
+        Dim f As frm_21_Rental = Open()
+        OnNext(Function(d) TypeOf d Is frm_ClassRental,
+               Sub(d)
+                   For Each c As Char In "F000000002" & vbCr
+                       d.GetType().GetMethod("frm_ClassRental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                           .Invoke(d, New Object() {d, New KeyPressEventArgs(c)})
+                   Next
+               End Sub)
+        Press(f, "btu_Class")
+        Assert.Equal("本をかえす", Txt(f, "lbl_Proc"))
+        Book(f, "100001")
+        Assert.Equal(0, CInt(OnLoan(100001)))
     End Sub
 
 End Class
