@@ -15,6 +15,12 @@ namespace CSharpTests
 			c.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { e });
 		}
 
+		static void Send(Control c, int msg, int buttons)
+		{
+			var m = Message.Create(c.Handle, msg, (IntPtr)buttons, (IntPtr)((20 << 16) | 60));
+			c.GetType().GetMethod("WndProc", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { m });
+		}
+
 		static Bitmap Paint(Control c)
 		{
 			var bmp = new Bitmap(c.Width, c.Height);
@@ -35,7 +41,8 @@ namespace CSharpTests
 				button.Click += (s, e) => clicks++;
 
 				var normal = Paint(button);
-				Call(button, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0));
+				// 左ボタンを押す（ウィンドウメッセージ WM_LBUTTONDOWN、座標 60,20）
+				Send(button, 0x201, 1);
 				var pressed = Paint(button);
 				// 押下中は SystemColors.Highlight の地に黒のグラデーション
 				Color p = pressed.GetPixel(60, 36), n = normal.GetPixel(60, 36);
@@ -43,8 +50,7 @@ namespace CSharpTests
 				Color h = SystemColors.Highlight;
 				Assert.True(Math.Abs(p.R - h.R) + Math.Abs(p.G - h.G) + Math.Abs(p.B - h.B) < 60, "pressed look is drawn in the highlight colour, got " + p);
 
-				Call(button, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0));
-				if (clicks == 0) button.PerformClick();
+				Send(button, 0x202, 0);	// WM_LBUTTONUP
 				Assert.Equal(1, clicks);
 			}
 		}
