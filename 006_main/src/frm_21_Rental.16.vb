@@ -195,7 +195,14 @@ Partial Public Class frm_21_Rental
                 WK_DATE = dtp_HenkouYotei.Value
         End Select
 
-        WK_DATE = HenkyakubiEncyou(WK_DATE.Date)
+        SetHenkyakuYotei(WK_DATE.Date)
+    End Sub
+
+    ''' <summary>
+    ''' 返却予定日(休館日なら次の開館日)を dtp_HenkouYotei と STR_DATEW_RENTAL(和暦)に入れる
+    ''' </summary>
+    Private Sub SetHenkyakuYotei(ByVal WK_DATE As Date)
+        WK_DATE = HenkyakubiEncyou(WK_DATE)
         ' 日付が変わると dtp_HenkouYotei_ValueChanged が表示を直す
         If dtp_HenkouYotei.Value.Date <> WK_DATE Then
             dtp_HenkouYotei.Value = WK_DATE
@@ -239,11 +246,7 @@ Partial Public Class frm_21_Rental
         Next i
 
         If iKikan > 0 Then
-            Dim WK_DATE As Date = HenkyakubiEncyou(DateAdd(DateInterval.Day, iKikan, dtp_Now.Value).Date)
-            If dtp_HenkouYotei.Value.Date <> WK_DATE Then
-                dtp_HenkouYotei.Value = WK_DATE
-            End If
-            STR_DATEW_RENTAL = MC.Str.GetWareki(Format(dtp_HenkouYotei.Value, "yyyy/MM/dd"))
+            SetHenkyakuYotei(DateAdd(DateInterval.Day, iKikan, dtp_Now.Value).Date)
         Else
             Henkyakubi(GuestType)
         End If

@@ -11,7 +11,6 @@ Partial Public Class frm_Etc_Yoyaku
     ''' <remarks>見つからなければメッセージを出して利用者情報を消す</remarks>
     Private Sub SearchUserInfo(ByVal UserCode As String)
         Dim selSql As String
-        Dim uName As String = ""
         Dim bFind As Boolean = False
 
         If Connection = "" Then
@@ -34,14 +33,8 @@ Partial Public Class frm_Etc_Yoyaku
                 oDataReader = oCommand.ExecuteReader
                 If oDataReader.Read Then
                     bFind = True
-                    '生徒氏名(小学校はふりがな)
-                    uName = oDataReader.Item("生徒氏名").ToString
-                    If School_Mode = 0 AndAlso oDataReader.Item("ふりがな").ToString <> "" Then
-                        uName = StrConv(oDataReader.Item("ふりがな").ToString, VbStrConv.Wide)
-                        uName = StrConv(uName, VbStrConv.Hiragana)
-                    End If
                     ' 氏名を先に入れる(txt_Name_TextChanged が番号と利用者情報を消すため)
-                    txt_Name.Text = uName
+                    txt_Name.Text = ReaderUserName()
                     txt_Code.Text = UserCode
                     txt_Gakka.Text = oDataReader.Item("学科").ToString
                     txt_Gakunen.Text = oDataReader.Item("学年").ToString
@@ -74,6 +67,16 @@ Partial Public Class frm_Etc_Yoyaku
             txt_Bangou.Text = ""
         End If
     End Sub
+
+    ''' <summary>
+    ''' 読んでいる行(oDataReader)の利用者の名前：生徒氏名(小学校はふりがなを全角のひらがなにしたもの)
+    ''' </summary>
+    Private Function ReaderUserName() As String
+        If School_Mode = 0 AndAlso oDataReader.Item("ふりがな").ToString <> "" Then
+            Return StrConv(StrConv(oDataReader.Item("ふりがな").ToString, VbStrConv.Wide), VbStrConv.Hiragana)
+        End If
+        Return oDataReader.Item("生徒氏名").ToString
+    End Function
 #End Region
 
 #Region "蔵書情報"
@@ -238,7 +241,6 @@ Partial Public Class frm_Etc_Yoyaku
     ''' <param name="objValue">条件のパラメータの値</param>
     Private Sub SetYoyakuData(ByVal strWhere As String, ByVal strParam As String, ByVal objValue As Object)
         Dim selSql As String
-        Dim uName As String
 
         If Connection = "" Then
             Connection = MC.Str.GetServerConnection()
@@ -267,20 +269,13 @@ Partial Public Class frm_Etc_Yoyaku
 
             oDataReader = oCommand.ExecuteReader
             Do While oDataReader.Read
-                '生徒氏名(小学校はふりがな)
-                uName = oDataReader.Item("生徒氏名").ToString
-                If School_Mode = 0 AndAlso oDataReader.Item("ふりがな").ToString <> "" Then
-                    uName = StrConv(oDataReader.Item("ふりがな").ToString, VbStrConv.Wide)
-                    uName = StrConv(uName, VbStrConv.Hiragana)
-                End If
-
                 Dim dr As DataRow = Me.tblYoyaku.NewRow
                 dr("選択") = False
                 dr("予約日") = oDataReader.Item("予約日")
                 dr("ID") = oDataReader.Item("ID")
                 dr("書名") = oDataReader.Item("書名").ToString
                 dr("生徒番号") = oDataReader.Item("生徒番号").ToString
-                dr("生徒氏名") = uName
+                dr("生徒氏名") = ReaderUserName()
                 dr("学科") = oDataReader.Item("学科").ToString
                 dr("学年") = oDataReader.Item("学年").ToString
                 dr("クラス") = oDataReader.Item("クラス").ToString
