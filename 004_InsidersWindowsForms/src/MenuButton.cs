@@ -163,6 +163,8 @@ namespace Insiders.Windows.Forms
 			path.AddArc(rect.Left, (rect.Bottom - radius.Height), radius.Width, radius.Height, 90, 90);
 			path.AddLine(rect.Left, (rect.Bottom - (int)Math.Round(radius.Height / 2f)), rect.Left, (rect.Top + (int)Math.Round(radius.Height / 2f)));
 			path.AddArc(rect.Left, rect.Top, radius.Width, radius.Height, 180, 90);
+			// Mono の libgdiplus は開いた図形から作った Region を空にする（ウィンドウが何も映さない）ので、図形を閉じる
+			path.CloseFigure();
 			return path;
 		}
 

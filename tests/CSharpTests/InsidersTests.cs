@@ -39,6 +39,8 @@ namespace CSharpTests
 				form.Show();
 				int clicks = 0;
 				button.Click += (s, e) => clicks++;
+				// 角の丸い形（Region）に中身がある: 無いと Mono の X11 ではボタンのウィンドウが何も映さない
+				Assert.NotEmpty(button.Region.GetRegionScans(new System.Drawing.Drawing2D.Matrix()));
 
 				var normal = Paint(button);
 				// 左ボタンを押す（ウィンドウメッセージ WM_LBUTTONDOWN、座標 60,20）
