@@ -1,6 +1,5 @@
 using System;
 using System.Drawing;
-using System.IO;
 using System.Text;
 using WelvaLia;
 using Xunit;
@@ -21,18 +20,7 @@ namespace CSharpTests
 		}
 
 		[Fact]
-		public void ExampleWritesPngsThatScanAsTheirValues()
-		{
-			string dir = Path.Combine(Path.GetTempPath(), "welvalia-example");
-			Directory.CreateDirectory(dir);
-			WelvaLiaExample.Program.Main(new[] { dir });
-			Assert.Equal("4901234567894", Scan(new Bitmap(Path.Combine(dir, "jan13.png")), BarcodeFormat.EAN_13));
-			Assert.Equal("WELVALIA-001", Scan(new Bitmap(Path.Combine(dir, "code39.png")), BarcodeFormat.CODE_39));
-			Assert.Equal("学校図書館 WelvaLia", Scan(new Bitmap(Path.Combine(dir, "qrcode.png")), BarcodeFormat.QR_CODE));
-		}
-
-		[Fact]
-		public void Jan13DrawsBarAndSpaceWidthsOfTheSymbol()
+		public void Jan13DrawsBarAndSpaceWidthsThatScanAsTheValue()
 		{
 			var bc = new BarCodeClass();
 			bc.Zoom = 200;				// 96dpi で 1モジュール 2ピクセル (Zoom 161)
@@ -55,12 +43,26 @@ namespace CSharpTests
 			Assert.Equal(22, first);
 			// 4901234567894: 101 + 左6桁 (パリティ LGLLGG) + 01010 + 右6桁 + 101
 			Assert.Equal("11131121123222121221141231111111123111141312121331121132111", runs.ToString());
+			Assert.Equal("4901234567894", Scan(bmp, BarcodeFormat.EAN_13));
 		}
 
 		[Fact]
-		public void Pdf417RowsScanAsTheValue()
+		public void Code39QrCodeAndPdf417ScanAsTheirValues()
 		{
+			// 太細比のエレメント (Code 39)、マトリックス (QR)、行 (PDF417) で描く
 			var bc = new BarCodeClass();
+			bc.Type = Types.Code39;
+			bc.CheckCharMode = false;
+			bc.Element = 3;
+			bc.Value = "WELVALIA-001";
+			Assert.Equal("WELVALIA-001", Scan(bc.GetBitmap(), BarcodeFormat.CODE_39));
+
+			bc.QRModel = QRModels.QRModel2;
+			bc.Type = Types.QRCode;
+			bc.Element = 4;
+			bc.Value = "学校図書館 WelvaLia";
+			Assert.Equal("学校図書館 WelvaLia", Scan(bc.GetBitmap(), BarcodeFormat.QR_CODE));
+
 			bc.Type = Types.PDF417;
 			bc.PDFLevel = 2;
 			bc.PDFRatio = 3;

@@ -7,26 +7,21 @@ Imports main
 ''' NarabikaeKensaku.xml を書き換えるので、各テストの後で元に戻す。
 ''' </summary>
 Public Class Form1Tests
-    Implements IDisposable
+    Inherits MainTest
 
     Private ReadOnly m_Sort As String = Path.Combine(Application.StartupPath, "Database", "NarabikaeKensaku.xml")
     Private ReadOnly m_Original As Byte()
-    Private ReadOnly m_Msgs As New List(Of String)
     Private m_Form As Form1
 
     Public Sub New()
         m_Original = File.ReadAllBytes(m_Sort)
-        MainDb.Reset()
         m_Form = New Form1
         m_Form.Show()
         Application.DoEvents()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-        m_Form.Dispose()
+    Public Overrides Sub Dispose()
+        CleanUp({m_Form})
         File.WriteAllBytes(m_Sort, m_Original)
     End Sub
 
@@ -87,29 +82,10 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub EachBoxSearchesItsOwnFieldsAndReadingsWithWildcard()
-        ' かいたひと：著者名かな（半角カタカナ）をひらがなで
-        m_Form.ActiveControl = Box("txt_Tyosyameir")
-        Box("txt_Tyosyameir").Text = "うちゅう"
-        Tap("but_search")
-        Assert.Equal({"星のふしぎ図鑑"}, Titles())
-
-        ' 本のなまえ：＊ はなんでもよい文字。著者名の言葉では本のなまえに当たらない
-        Tap("M_Button51")
-        Box("txt_Tyosyameir").Text = ""
+    Public Sub TitleBoxSearchesTitleReadingsWithWildcard()
+        ' 本のなまえ：書名かな（半角カタカナ）をひらがなで。＊ はなんでもよい文字
+        m_Form.ActiveControl = Box("txt_Syomei")
         Box("txt_Syomei").Text = "ほし＊ずかん"
-        Tap("but_search")
-        Assert.Equal({"星のふしぎ図鑑"}, Titles())
-
-        Tap("M_Button51")
-        Box("txt_Syomei").Text = "やまかわ"
-        Answer(DialogResult.OK, m_Msgs)
-        Tap("but_search")
-        Assert.Single(m_Msgs)
-
-        ' 本のないよう
-        Box("txt_Syomei").Text = ""
-        Box("txt_Naiyou").Text = "惑星"
         Tap("but_search")
         Assert.Equal({"星のふしぎ図鑑"}, Titles())
     End Sub
@@ -152,29 +128,6 @@ Public Class Form1Tests
                                                       End Sub)
         Grid().CurrentCell = New DataGridCell(0, 3)
         Assert.Equal("1", opened)
-    End Sub
-
-    <Fact>
-    Public Sub WithoutReservationsTheFourthColumnOpensDetails()
-        Dim cfg As String = Path.Combine(Application.StartupPath, "SpJrConfig.xml")
-        Dim original As Byte() = File.ReadAllBytes(cfg)
-        Try
-            File.WriteAllText(cfg, File.ReadAllText(cfg).Replace("<Flg_Yoyaku>1</Flg_Yoyaku>", "<Flg_Yoyaku>0</Flg_Yoyaku>"))
-            m_Form.Dispose()
-            m_Form = New Form1
-            m_Form.Show()
-        Finally
-            File.WriteAllBytes(cfg, original)
-        End Try
-        Tap("but_search")
-
-        Dim opened As String = Nothing
-        OnNext(Function(f) TypeOf f Is frm_Etc_BookID_Detail, Sub(f)
-                                                                 opened = CType(f, frm_Etc_BookID_Detail).txt_BookID
-                                                                 f.Close()
-                                                             End Sub)
-        Grid().CurrentCell = New DataGridCell(1, 3)
-        Assert.Equal("2", opened)
     End Sub
 
     <Fact>

@@ -84,3 +84,18 @@ Public Module MainDb
              book, student, returned Is Nothing, D(days), D(due), If(returned Is Nothing, Nothing, D(CInt(returned))), lent.Year, lent.Month, lent.Day)
     End Sub
 End Module
+
+''' <summary>006 のテストの土台：各テストの前に表を入れ直し（MainDb.Reset）、後で CleanUp する。m_Msgs はメッセージボックスの本文</summary>
+Public MustInherit Class MainTest
+    Implements IDisposable
+
+    Protected ReadOnly m_Msgs As New List(Of String)
+
+    Public Sub New()
+        MainDb.Reset()
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        CleanUp()
+    End Sub
+End Class

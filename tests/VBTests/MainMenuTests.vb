@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text.RegularExpressions
 Imports MainMenu = main.frm_01_Main
 
 ''' <summary>
@@ -7,31 +5,7 @@ Imports MainMenu = main.frm_01_Main
 ''' 画面は Instance（プログラムの起動と同じ）で作る。SpJrConfig.xml を書き換えるので、各テストの後で元に戻す。
 ''' </summary>
 Public Class MainMenuTests
-    Implements IDisposable
-
-    Private ReadOnly m_Cfg As String = Path.Combine(Application.StartupPath, "SpJrConfig.xml")
-    Private ReadOnly m_Original As Byte()
-    Private ReadOnly m_Msgs As New List(Of String)
-    Private m_Changed As Boolean
-
-    Public Sub New()
-        m_Original = File.ReadAllBytes(m_Cfg)
-        MainDb.Reset()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-        If m_Changed Then File.WriteAllBytes(m_Cfg, m_Original)
-    End Sub
-
-    ''' <summary>設定ファイルの要素 name の値を value にする（Nothing なら要素を消す）</summary>
-    Private Sub SetConfig(ByVal name As String, ByVal value As String)
-        m_Changed = True
-        File.WriteAllText(m_Cfg, Regex.Replace(File.ReadAllText(m_Cfg), "<" & name & ">[^<]*</" & name & ">",
-                                               If(value Is Nothing, "", "<" & name & ">" & value & "</" & name & ">")))
-    End Sub
+    Inherits MainTest
 
     Private Function OpenMenu() As MainMenu
         Dim frm As MainMenu = MainMenu.Instance

@@ -34,12 +34,30 @@ Public Module Modal
         tm.Start()
     End Sub
 
-    ''' <summary>まだ出番の来ていない応答を取り消す（テストの後始末）</summary>
-    Public Sub StopAll()
+    ''' <summary>exe の横の SpJrConfig.xml（005 と 006 が読む設定）と、テストが始まる前のその中身</summary>
+    Public ReadOnly ConfigFile As String = IO.Path.Combine(Application.StartupPath, "SpJrConfig.xml")
+    Private ReadOnly m_Config As Byte() = IO.File.ReadAllBytes(ConfigFile)
+
+    ''' <summary>SpJrConfig.xml の要素 name の値を value にする（Nothing なら要素を消す）。CleanUp で元に戻る</summary>
+    Public Sub SetConfig(ByVal name As String, ByVal value As String)
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding(932)
+        IO.File.WriteAllText(ConfigFile, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(ConfigFile, sjis), "<" & name & ">[^<]*</" & name & ">",
+                                                                             If(value Is Nothing, "", "<" & name & ">" & value & "</" & name & ">")), sjis)
+    End Sub
+
+    ''' <summary>
+    ''' テストの後始末：まだ出番の来ていない応答を取り消し、開いている画面と closed（閉じたが Dispose されていない
+    ''' ダイアログ）を Dispose し、SpJrConfig.xml を元に戻す
+    ''' </summary>
+    Public Sub CleanUp(Optional ByVal closed As IEnumerable(Of Form) = Nothing)
         For Each tm As Timer In m_Timers
             tm.Dispose()
         Next
         m_Timers.Clear()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Concat(If(closed, New Form() {})).ToList()
+            f.Dispose()
+        Next
+        IO.File.WriteAllBytes(ConfigFile, m_Config)
     End Sub
 
     ''' <summary>次のメッセージボックスの本文を texts に加え、result で答える</summary>

@@ -9,26 +9,12 @@ Imports prjSP_Jr_Config
 Public Class PrjSPJrConfigTests
     Implements IDisposable
 
-    Private ReadOnly m_Cfg As String = Path.Combine(Application.StartupPath, "SpJrConfig.xml")
-    Private ReadOnly m_Original As Byte()
+    Private ReadOnly m_Original As Byte() = File.ReadAllBytes(ConfigFile)
     Private ReadOnly m_Msgs As New List(Of String)
     Private Const EXIT_MSG As String = "環境設定」を終了しますか？"
 
-    Public Sub New()
-        m_Original = File.ReadAllBytes(m_Cfg)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        StopAll()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-        File.WriteAllBytes(m_Cfg, m_Original)
-    End Sub
-
-    ''' <summary>保存されたパスワードを password にした SpJrConfig.xml を置く</summary>
-    Private Sub StorePassword(ByVal password As String)
-        File.WriteAllText(m_Cfg, File.ReadAllText(m_Cfg).Replace("<ConfigPass></ConfigPass>", "<ConfigPass>" & password & "</ConfigPass>"))
+        CleanUp()
     End Sub
 
     ''' <summary>パスワード画面を開いて入力し ＯＫ を押す。開いた設定画面（無ければ Nothing）を返す</summary>
@@ -42,13 +28,13 @@ Public Class PrjSPJrConfigTests
 
     Private Function Saved() As XmlElement
         Dim doc As New XmlDocument
-        doc.Load(m_Cfg)
+        doc.Load(ConfigFile)
         Return doc.DocumentElement
     End Function
 
     <Fact>
     Public Sub LogInWithStoredPasswordOpensSettingsFormWithStoredValues()
-        StorePassword("Secret")
+        SetConfig("ConfigPass", "Secret")
         Dim pw As frm_00_Password = Nothing
         Dim main As frm_01_Main = Login("  secret ", pw)
 
@@ -63,7 +49,7 @@ Public Class PrjSPJrConfigTests
 
     <Fact>
     Public Sub WrongPasswordShowsErrorAndStaysButMasterWordOpens()
-        StorePassword("Secret")
+        SetConfig("ConfigPass", "Secret")
         Answer(DialogResult.OK, m_Msgs)
         Dim pw As frm_00_Password = Nothing
         Assert.Null(Login("Secret2", pw))
@@ -99,25 +85,32 @@ Public Class PrjSPJrConfigTests
         Assert.Equal("C:\Library\Database\", x("UseMstDir").InnerText)
         ' 空のパスワードは全角スペース（Shift_JIS で 81 40）で書かれる
         Assert.Equal("　", x("ConfigPass").InnerText)
-        Assert.Contains("81-40", BitConverter.ToString(File.ReadAllBytes(m_Cfg)))
+        Assert.Contains("81-40", BitConverter.ToString(File.ReadAllBytes(ConfigFile)))
     End Sub
 
+    ''' <summary>
+    ''' ネットワークの検索は進行表示（prjProgressBar.exe、無ければ例外）を出して終わる。この機械から見えるのはこのコンピュータ
+    ''' だけで共有 \\名前\SpJr5 は無いので一覧は空、フォルダも決まらないので登録は断られる
+    ''' </summary>
     <Fact>
-    Public Sub NetworkModeWithoutFolderShowsMessageAndSavesNothing()
+    Public Sub NetworkSearchAndNetworkModeWithoutFolderShowsMessageAndSavesNothing()
         Dim main As frm_01_Main = Login("")
         Ctl(Of CheckBox)(main, "Chk_NetworkOK").Checked = True
+        Click(main, "btn_Search_Click")
+        Assert.Empty(Ctl(Of ListView)(main, "LV_NetWorkPC").Items)
+        Assert.Equal(Cursors.Default, main.Cursor)
         Assert.Equal("", Ctl(Of TextBox)(main, "txt_UseDir").Text)
         Answer(DialogResult.OK, m_Msgs)
         Click(main, "btn_Set_Click")
 
         Assert.Equal({"ネットワークコンピュータが指定されていません。"}, m_Msgs)
-        Assert.Equal(m_Original, File.ReadAllBytes(m_Cfg))
+        Assert.Equal(m_Original, File.ReadAllBytes(ConfigFile))
         Assert.True(main.Visible)
     End Sub
 
     <Fact>
     Public Sub ChangedPasswordIsSavedAndOpensNextLogin()
-        StorePassword("Secret")
+        SetConfig("ConfigPass", "Secret")
         Dim main As frm_01_Main = Login("secret")
         OnNext(Function(f) TypeOf f Is frm_02_Password,
                Sub(f)
@@ -181,17 +174,6 @@ Public Class PrjSPJrConfigTests
         Assert.Equal("", Ctl(Of TextBox)(main, "txt_Share_Search").Text)
         Assert.Single(m_Msgs)
         Assert.EndsWith("」基本ソフトのデータベースフォルダではありません。", m_Msgs(0))
-    End Sub
-
-    ''' <summary>検索：この機械のネットワークには SpJr5 の共有が無いので、一覧は空で終わる</summary>
-    <Fact>
-    Public Sub NetworkSearchEndsWithEmptyList()
-        Dim main As frm_01_Main = Login("")
-        Ctl(Of CheckBox)(main, "Chk_NetworkOK").Checked = True
-        Click(main, "btn_Search_Click")
-
-        Assert.Equal(0, Ctl(Of ListView)(main, "LV_NetWorkPC").Items.Count)
-        Assert.Equal(Cursors.Default, main.Cursor)
     End Sub
 
     <Fact>

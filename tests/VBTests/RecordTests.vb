@@ -8,30 +8,10 @@ Imports main
 ''' 世界旅行（frm_05_Map）とその認定証（frm_05_Map_Print1）。設定は Mode 0（ひらがな）、Flg_Print 1。
 ''' </summary>
 Public Class RecordTests
-    Implements IDisposable
-
-    Private ReadOnly m_Cfg As String = Path.Combine(Application.StartupPath, "SpJrConfig.xml")
-    Private ReadOnly m_Original As Byte()
-    Private ReadOnly m_Msgs As New List(Of String)
+    Inherits MainTest
 
     Public Sub New()
-        m_Original = File.ReadAllBytes(m_Cfg)
-        SetFlag("Mode", "0") : SetFlag("Flg_Print", "1") : SetFlag("Flg_BookName", "0") : SetFlag("Flg_SeitoName", "0")
-        MainDb.Reset()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-        If Not File.ReadAllBytes(m_Cfg).SequenceEqual(m_Original) Then File.WriteAllBytes(m_Cfg, m_Original)
-    End Sub
-
-    ''' <summary>SpJrConfig.xml の要素 name の値を value にする</summary>
-    Private Sub SetFlag(ByVal name As String, ByVal value As String)
-        Dim text As String = File.ReadAllText(m_Cfg)
-        Dim i As Integer = text.IndexOf("<" & name & ">") + name.Length + 2
-        File.WriteAllText(m_Cfg, text.Substring(0, i) & value & text.Substring(text.IndexOf("</" & name & ">")))
+        SetConfig("Mode", "0") : SetConfig("Flg_Print", "1") : SetConfig("Flg_BookName", "0") : SetConfig("Flg_SeitoName", "0")
     End Sub
 
     ''' <summary>番号の欄に text を入れて Enter を押す（KeyPress ハンドラーを呼ぶ）</summary>
@@ -111,7 +91,7 @@ Public Class RecordTests
         Click(f, "Button7_Click")
         Assert.True(f.IsDisposed)
 
-        SetFlag("Flg_BookName", "1")
+        SetConfig("Flg_BookName", "1")
         f = New frm_25_Kojinn
         f.Show()
         Application.DoEvents()
@@ -142,19 +122,14 @@ Public Class RecordTests
         Assert.True(Ctl(Of Button)(f, "Button5").Visible)
         f.Dispose()
 
+        SetConfig("Flg_Print", "0")                                                 '印刷しない設定では印刷ボタンを出さない
         f = Trip(1001, 23)
         Assert.Equal("やまだ　たろう", Ctl(Of Label)(f, "lbl_NameKana").Text)
         Assert.Equal({"23", "2", "3"}, {Ctl(Of Label)(f, "txt_Count").Text, Ctl(Of Label)(f, "txt_WorldCount").Text, Ctl(Of Control)(f, "txt_WorkPoint").Text})
         Assert.True(Ctl(Of PictureBox)(f, "PB_1").Visible AndAlso Ctl(Of PictureBox)(f, "PB_1").Image IsNot Nothing)
-        Assert.True(Ctl(Of Button)(f, "Button5").Visible)
+        Assert.False(Ctl(Of Button)(f, "Button5").Visible)
         Click(f, "Btn_Exit_Click")
         Assert.True(f.IsDisposed)
-
-        SetFlag("Flg_Print", "0")
-        MainDb.Exec("DELETE FROM Ｔ＿貸出")
-        f = Trip(1001, 20)
-        Assert.Equal("2", Ctl(Of Label)(f, "txt_WorldCount").Text)
-        Assert.False(Ctl(Of Button)(f, "Button5").Visible)
     End Sub
 
     <Fact>

@@ -6,19 +6,7 @@ Imports main
 ''' SpJrConfig.xml は Mode 0（ひらがなの文言）。
 ''' </summary>
 Public Class RentalTests
-    Implements IDisposable
-
-    Private ReadOnly m_Msgs As New List(Of String)
-
-    Public Sub New()
-        MainDb.Reset()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-    End Sub
+    Inherits MainTest
 
     ''' <summary>メニューと同じように画面を開く（frm: "kasidasi" / "henkyaku" / ""、oneBox: 一括入力の欄 Group_Code を出す）</summary>
     Private Function Open(Optional ByVal frm As String = "", Optional ByVal oneBox As Boolean = False) As frm_21_Rental

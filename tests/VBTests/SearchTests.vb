@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text.RegularExpressions
 Imports main
 
 ''' <summary>
@@ -7,31 +5,21 @@ Imports main
 ''' SpJrConfig.xml を Mode=1・Flg_Yoyaku=1 にして使い、各テストの後で元に戻す。
 ''' </summary>
 Public Class SearchTests
-    Implements IDisposable
+    Inherits MainTest
 
-    Private ReadOnly m_Cfg As String = Path.Combine(Application.StartupPath, "SpJrConfig.xml")
-    Private ReadOnly m_Original As Byte()
-    Private ReadOnly m_Msgs As New List(Of String)
     Private ReadOnly m_Dialogs As New List(Of Form)   ' 閉じたダイアログ（プログラムは Dispose しない）
 
     Public Sub New()
-        m_Original = File.ReadAllBytes(m_Cfg)
-        Dim s As String = Text.Encoding.GetEncoding(28591).GetString(m_Original)
-        s = Regex.Replace(s, "<Mode>\d*</Mode>", "<Mode>1</Mode>")
-        s = Regex.Replace(s, "<Flg_Yoyaku>\d*</Flg_Yoyaku>", "<Flg_Yoyaku>1</Flg_Yoyaku>")
-        File.WriteAllBytes(m_Cfg, Text.Encoding.GetEncoding(28591).GetBytes(s))
-        MainDb.Reset()
+        SetConfig("Mode", "1")
+        SetConfig("Flg_Yoyaku", "1")
         ' ISBN と、帯出禁止の 1 冊だけの書誌 3
         MainDb.Exec("UPDATE Ｔ＿図書詳細 SET ISBN = '978-4-123456-78-4' WHERE ID = 1")
         MainDb.Exec("INSERT INTO Ｔ＿図書詳細 (ID, 書名, 著者名) VALUES (3, '古い地図', '地図会')")
         MainDb.Exec("INSERT INTO Ｔ＿図書 (登録番号, ID, 除籍フラグ, 不明図書フラグ, 帯出禁止フラグ) VALUES (100007, 3, 0, 0, 1)")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().Concat(m_Dialogs).ToList()
-            f.Dispose()
-        Next
-        File.WriteAllBytes(m_Cfg, m_Original)
+    Public Overrides Sub Dispose()
+        CleanUp(m_Dialogs)
     End Sub
 
     ''' <summary>検索画面を開き、条件（項目, 値）を 1 から順に入れて「検索開始」を押す。and1: 1 と 2 の間を AND にするか</summary>

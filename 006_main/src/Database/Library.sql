@@ -125,6 +125,7 @@ CREATE TABLE [Ｔ＿基本情報] (
   [登録番号自動表示] BIT,
   [予約表示] INT,
   [予約表示フラグ] BIT,
+  [予約者名表示] BIT DEFAULT 1,
   [図書記号項目] NVARCHAR(50),
   [個人宛メッセージ] BIT,
   [返却日貸出] BIT,
