@@ -1249,8 +1249,6 @@ Public Class frm_22_Rireki
         End If
 
         If Len(txt_TourokuNo.Text) > 0 Then
-            ' The text is converted to Double at this call, so it must be numeric. Text that fails
-            ' the conversion raises before GetBookInfo's Try is entered.
             If GetBookInfo(txt_TourokuNo.Text) = False Then
                 txt_Syomei.Text = "資料が存在しません"
                 txt_TourokuNo.Text = ""
@@ -1328,8 +1326,7 @@ Public Class frm_22_Rireki
         End If
 
         If Len(txt_TourokuNo.Text) > 0 Then
-            ' Same numeric precondition as in Validating. On failure every field is reset and
-            ' Book_No becomes 0, so Jisseki shows nothing.
+            ' On failure every field is reset and Book_No becomes 0, so Jisseki shows nothing.
             If GetBookInfo(txt_TourokuNo.Text) = False Then
                 txt_Syomei.Text = ""
                 txt_TourokuNo.Text = ""
@@ -1366,7 +1363,7 @@ Public Class frm_22_Rireki
 
 
     '図書名等の取得
-    Private Function GetBookInfo(ByVal IN_BOOK_NO As Double) As Boolean
+    Private Function GetBookInfo(ByVal IN_BOOK_NO As String) As Boolean
         ' Looks up the title and call number by registration number. On a match it sets Book_No
         ' from the box text and clears the box; with no match it shows a message for the current
         ' mode and sets Book_No to 0.
@@ -1385,12 +1382,12 @@ Public Class frm_22_Rireki
             Conn.ConnectionString = Connection  ' ConnectionStringを設定
             Command.Connection = Conn
             Command.CommandText = SQLStr
-            Command.Parameters.AddWithValue("@BOOK_NO", IN_BOOK_NO)
+            Command.Parameters.AddWithValue("@BOOK_NO", Val(IN_BOOK_NO))
             Conn.Open() ' DBをオープン
             DataReader = Command.ExecuteReader()
             ' No matching book row. Book_No is reset to 0 so later searches do not run against the
             ' previous book.
-            If DataReader.HasRows = False Then
+            If Not IsNumeric(IN_BOOK_NO) OrElse DataReader.HasRows = False Then
 
                 Book_No = Nothing
                 If Mode = 0 Then

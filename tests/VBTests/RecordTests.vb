@@ -52,10 +52,12 @@ Public Class RecordTests
 
         Answer(DialogResult.OK, m_Msgs)
         Enter(f, "txt_TourokuNo", "TextBox4_KeyPress", "999999")
+        Answer(DialogResult.OK, m_Msgs)
+        Enter(f, "txt_TourokuNo", "TextBox4_KeyPress", "AB")
         Ctl(Of MaskedTextBox)(f, "txt_Date1").Text = "2026/13/40"
         Answer(DialogResult.OK, m_Msgs)
         Click(f, "txt_Date2_Validated")
-        Assert.Equal({"にゅうりょくされたばんごうが、まちがっています。", "きかんのせっていが、まちがっています。"}, m_Msgs)
+        Assert.Equal({"にゅうりょくされたばんごうが、まちがっています。", "にゅうりょくされたばんごうが、まちがっています。", "きかんのせっていが、まちがっています。"}, m_Msgs)
 
         Click(f, "Button6_Click")
         Assert.Equal("", Ctl(Of TextBox)(f, "txt_Syomei").Text)
