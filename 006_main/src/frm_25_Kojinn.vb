@@ -1438,12 +1438,12 @@ Public Class frm_25_Kojinn
             txt_Date2.Text = Format(Now, "yyyy/MM/dd")
         End If
 
-        Seito_No = 0
 
 
         ' An empty box skips the lookup, so the box cleared by a successful Seito_NoK is not
         ' looked up again.
         If Len(txt_SeitoNo.Text) > 0 Then
+            Seito_No = 0
             'キュート関数検索
             If Not IsNumeric(txt_SeitoNo.Text) Then
                 Select Case Mode

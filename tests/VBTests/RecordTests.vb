@@ -82,6 +82,10 @@ Public Class RecordTests
         Assert.Equal({"はらぺこねこの一週間", "星のふしぎ図鑑"}, Grid(f, "DG_KojinnRireki", "書名"))
         Assert.Equal({"×", "○"}, Grid(f, "DG_KojinnRireki", "状況"))
         Assert.Equal("あなたがかりた本は、2さつです。", f.Controls.Find("LBL", True)(0).Text)
+        Click(f, "txt_SeitoNo_Validated")
+        Ctl(Of MaskedTextBox)(f, "txt_Date1").Text = MainDb.D(-25)
+        Click(f, "txt_Date2_Validated")
+        Assert.Equal({"星のふしぎ図鑑"}, Grid(f, "DG_KojinnRireki", "書名"))
 
         Answer(DialogResult.OK, m_Msgs)
         Enter(f, "txt_SeitoNo", "txt_SeitoNo_KeyPress", "5555")
