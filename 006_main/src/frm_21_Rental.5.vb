@@ -517,6 +517,7 @@ SKIP_FROM:
                         Me.txt_BooksCode.Focus()
                         Exit Sub
                     End If
+                    If Me.txt_BooksCode.Text = "" Then Exit Sub     '断った本(帯出禁止)は GetBookInfo が欄を消して True を返す
 
                     ' When the item has reservations and Yoyaku_z returns 1, a False result from
                     ' YoyakuBook2 blocks the loan. Any other Yoyaku_z result only shows message 18

@@ -145,6 +145,7 @@ Public Class RentalTests
         MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (1, 1101, @p0)", D(-1))
         Dim f As frm_21_Rental = Open()
         Assert.Equal("先に予約している利用者がいるので、貸出できません。", Lend(f, "1001", "100002"))
+        Assert.Equal("この本は、かしだすことができません。", Lend(f, "1001", "100006"))   '予約で断った次の帯出禁止
         Assert.Equal("きょうかえした本は、かしだせません。", Lend(f, "1001", "100004"))
         MainDb.Exec("DELETE FROM Ｔ＿予約")
         Lend(f, "1001", "100001")                                                   '自動返却して貸す
