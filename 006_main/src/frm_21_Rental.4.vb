@@ -25,9 +25,9 @@ Partial Public Class frm_21_Rental
 
             ' After the move, if focus sits on the book box while the patron box is out of the tab
             ' order, no Validating event fires for this Enter. The book handlers are therefore run
-            ' here directly, with no event arguments.
+            ' here directly; Validating gets its own CancelEventArgs, whose Cancel nothing reads.
             If Me.ActiveControl.Name = "txt_BooksCode" And txt_GuestCode.TabStop = False Then
-                txt_BooksCode_Validating(txt_BooksCode, Nothing)
+                txt_BooksCode_Validating(txt_BooksCode, New System.ComponentModel.CancelEventArgs)
                 txt_BooksCode_Validated(txt_BooksCode, Nothing)
             End If
             If Me.ActiveControl.Name = "txt_AllCode" Then

@@ -76,6 +76,8 @@ Public Class RentalTests
         MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (2, 1101, @p0)", D(-1))
         Dim f As frm_21_Rental = Open("henkyaku")
         Assert.Equal("本をかえす", Txt(f, "lbl_Proc"))
+        Book(f, "0")                                                                 '資料番号 0 は断って消す
+        Assert.Equal("", Txt(f, "txt_BooksCode"))
 
         Book(f, "100001")
         Assert.Equal(0, CInt(OnLoan(100001)))
