@@ -559,9 +559,9 @@ Partial Public Class frm_21_Rental
         lbl_siryoumei.Text = ""
         lbl_action.Text = ""
 
-        ' Cls is set before the dialog opens so the restore code after it treats the screen as
-        ' class mode.
-        Cls = 1
+        ' Cls is set before the dialog opens only when the screen already shows class lending, so
+        ' that 戻る restores it; otherwise only a class chosen in the dialog sets it.
+        If txt_Simei.Text = "*クラス貸出*" Then Cls = 1
         ' The class selection dialog is modal, so the code below runs only after it closes.
         Dim Form21_Rental_1 As New frm_ClassRental
         Form21_Rental_1.OwnerFormName = Me.Name

@@ -98,6 +98,9 @@ Public Class RentalTests
     <Fact>
     Public Sub ClassLending_LendsToClassAsStudentZero()
         Dim f As frm_21_Rental = Open()
+        OnNext(Function(d) TypeOf d Is frm_ClassRental, Sub(d) Click(d, "btn_Exit_Click"))
+        Press(f, "btu_Class")                                                       '戻る：クラス貸出にしない
+        Assert.Equal("", Txt(f, "txt_Simei"))
         OnNext(Function(d) TypeOf d Is frm_ClassRental,
                Sub(d)
                    Ctl(Of ComboBox)(d, "cmb_Class").SelectedItem = " - 3 年 1 組 "
