@@ -472,7 +472,7 @@ Partial Public Class frm_21_Rental
             lbl_Seikyu.Text = ""
 
             m_strBeforeGuest = txt_GuestCode.Text
-            m_strBeforeSyoribi = Format(Now, "yyyy/MM/dd")
+            m_strBeforeSyoribi = Nitiji_K
             m_strBeforeSyori = lbl_Proc.Text
 
 

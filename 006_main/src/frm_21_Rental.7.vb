@@ -826,7 +826,7 @@ Partial Public Class frm_21_Rental
 		thrdelYoyaku.Join()
 		
 		'''''''''''''''''最後の処理日を取得
-		m_strBeforeSyoribi = Format(Now, "yyyy/MM/dd")
+		m_strBeforeSyoribi = Nitiji_K
 		m_strBeforeSyori = lbl_Proc.Text
 		'''''''''''''本日貸出数を取得
 		txt_Rental.Text = Format(m_clsResql.getRentalDataCount_Today(m_Connection, Nothing), "#,##0")

@@ -117,7 +117,7 @@ Partial Public Class frm_21_Rental
             delRiyousya = CDbl(m_strBeforeGuest)
             delId = Id
             StartTime = Environment.TickCount
-            m_strBeforeSyoribi = Format$(Now, "yyyy/MM/dd")
+            m_strBeforeSyoribi = Nitiji_K
             m_strBeforeSyori = lbl_Proc.Text
             StartTime = Environment.TickCount
             txt_Rental.Text = Format$(m_clsResql.getRentalDataCount_Today(m_Connection, Nothing), "#,##0")   '14-07-02

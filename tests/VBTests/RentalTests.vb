@@ -264,6 +264,13 @@ Public Class RentalTests
         Lend(f, "1001", "100001")
         Assert.Equal(D(-1), CDate(MainDb.Scalar("SELECT 貸出年月日 FROM Ｔ＿貸出 WHERE 登録番号 = 100001")).ToString("yyyy/MM/dd"))
         Assert.Equal(D(6), Due(100001))
+        Press(f, "btu_Torikesi")                                                    '処理日の貸出・返却を取り消す
+        Assert.Equal(0, CInt(MainDb.Scalar("SELECT COUNT(*) FROM Ｔ＿貸出")))
+        Lend(f, "1001", "100001")
+        Press(f, "btu_Henkyaku")
+        Book(f, "100001")
+        Press(f, "btu_Torikesi")
+        Assert.Equal(1, CInt(OnLoan(100001)))
     End Sub
 
     <Fact>
