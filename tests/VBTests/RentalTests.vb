@@ -96,6 +96,16 @@ Public Class RentalTests
     End Sub
 
     <Fact>
+    Public Sub Return_ReservedBookHidesReserverWhenBaseInfoSaysSo()
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET 予約者名表示 = 0")
+        MainDb.Lend(100004, 1002, -2, 5)
+        MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (2, 1101, @p0)", D(-1))
+        Dim f As frm_21_Rental = Open("henkyaku")
+        Book(f, "100004")
+        Assert.Equal("予約資料が返却されました。 予約日 " & D(-1) & " 予約者 ＊＊年 ＊＊＊組 ＊＊＊＊＊＊", Txt(f, "Mssage"))
+    End Sub
+
+    <Fact>
     Public Sub ClassLending_LendsToClassAsStudentZero()
         Dim f As frm_21_Rental = Open()
         OnNext(Function(d) TypeOf d Is frm_ClassRental, Sub(d) Click(d, "btn_Exit_Click"))
