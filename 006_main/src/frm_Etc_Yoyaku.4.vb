@@ -382,10 +382,10 @@ Partial Public Class frm_Etc_Yoyaku
 
                 '読み込み
                 LV_User.Items.Add(New System.Windows.Forms.ListViewItem(New String() _
-                    {oDataReader.Item("学科"), _
-                     oDataReader.Item("学年"), _
-                     oDataReader.Item("クラス"), _
-                     oDataReader.Item("出席番号"), _
+                    {oDataReader.Item("学科").ToString, _
+                     oDataReader.Item("学年").ToString, _
+                     oDataReader.Item("クラス").ToString, _
+                     oDataReader.Item("出席番号").ToString, _
                      oDataReader.Item("性別_男女"), _
                      uFurigana, _
                      oDataReader.Item("生徒番号")}))

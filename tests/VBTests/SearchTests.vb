@@ -127,6 +127,23 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub NameListShowsUsersWithEmptyClassFields()
+        Dim found As New List(Of String)
+        Reserve("はらぺこ",
+                Sub(y)
+                    ' 名前を入れて Enter → 利用者一覧（学科・出席番号が NULL の利用者も出る）
+                    For Each n As String In {"山田", "中村"}
+                        Ctl(Of TextBox)(y, "txt_Name").Text = n
+                        y.GetType().GetMethod("txt_Name_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(y, New Object() {y, New KeyEventArgs(Keys.Enter)})
+                        For Each it As ListViewItem In Ctl(Of ListView)(y, "LV_User").Items
+                            found.Add(it.SubItems(5).Text & ":" & it.SubItems(6).Text)
+                        Next
+                    Next
+                End Sub)
+        Assert.Equal({"山田 太郎:1001", "中村 先生:9001"}, found)
+    End Sub
+
+    <Fact>
     Public Sub ReservationRefusedOverLimitOrForBookThatCannotBeLent()
         ' 1002 は予約可能冊数 2 冊まで予約済み、1001 は同じ本を予約済み
         MainDb.Exec("INSERT INTO Ｔ＿予約 (ID, 生徒番号, 予約日) VALUES (2, 1002, @p0), (9, 1002, @p0), (1, 1001, @p0)", MainDb.D(-1))
