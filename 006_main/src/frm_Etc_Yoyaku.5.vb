@@ -257,6 +257,7 @@ Partial Public Class frm_Etc_Yoyaku
         selSql = selSql & "ORDER BY Ｔ＿予約.予約日 ASC, Ｔ＿予約.ID ASC"
 
         Me.tblYoyaku.Rows.Clear()
+        Me.Grid_Yoyaku.DataSource = Nothing    '外して入れ直し、後で付け直す（Mono の DataGrid は付けたまま入れ直した表の行数を数え直さず、2 行目から先を選べない）
         Try
             oConn.ConnectionString = Connection
             oCommand.Connection = oConn
@@ -298,6 +299,7 @@ Partial Public Class frm_Etc_Yoyaku
                 oConn.Close()
             End If
         End Try
+        Me.Grid_Yoyaku.DataSource = Me.tblYoyaku
     End Sub
 #End Region
 

@@ -177,6 +177,9 @@ Public Class SearchTests
         y.Show()
         Dim sel As Func(Of String) = Function() String.Join(",", Yoyaku(y).Rows.Cast(Of DataRow)().Select(Function(r) r("ID") & "=" & r("選択")))
         Assert.Equal("1=False,2=False", sel())
+        ' 予約帳の 2 行目を選ぶ
+        Ctl(Of DataGrid)(y, "Grid_Yoyaku").CurrentCell = New DataGridCell(1, 0)
+        Assert.Equal("予約　-　[ 2 / 2 ]", Ctl(Of DataGrid)(y, "Grid_Yoyaku").CaptionText)
         Click(y, "but_Choice_Click")
         Assert.Equal("1=True,2=False", sel())
         Click(y, "but_Release_Click")
