@@ -175,6 +175,7 @@ Partial Public Class frm_Etc_Yoyaku
         If Not IsNumeric(txt_Code.Text) Then
             Exit Sub
         End If
+        txt_Code.Tag = txt_Code.Text    '扱った番号(同じ番号のまま欄を離れても txt_Code_Validated は繰り返さない)
         If Me.Id <> 0 AndAlso YoyakuSumi() = False Then
             iSeigen = Seigen()
             If Sassu() >= iSeigen Then

@@ -48,7 +48,7 @@ Partial Public Class frm_Etc_Yoyaku
     Private Sub txt_Code_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Code.Validated
         Dim serchRtnStr As String
 
-        If txt_Code.Text.Length = 0 Then
+        If txt_Code.Text.Length = 0 Or txt_Code.Text = txt_Code.Tag Then
             Exit Sub
         End If
 

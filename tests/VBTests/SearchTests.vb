@@ -152,6 +152,10 @@ Public Class SearchTests
                     Answer(DialogResult.OK, m_Msgs)
                     Ctl(Of TextBox)(y, "txt_Code").Text = "1002"
                     Click(y, "txt_Code_Validated")
+                    ' 同じ番号のまま欄を離れても（戻る）もう一度は断らない
+                    Answer(DialogResult.OK, m_Msgs)
+                    Click(y, "txt_Code_Validated")
+                    StopAll()
                     Ctl(Of TextBox)(y, "txt_Code").Text = "1001"
                     Click(y, "txt_Code_Validated")
                 End Sub)
