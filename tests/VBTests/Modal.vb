@@ -34,6 +34,14 @@ Public Module Modal
         tm.Start()
     End Sub
 
+    ''' <summary>まだ出番の来ていない応答を取り消す</summary>
+    Public Sub StopAll()
+        For Each tm As Timer In m_Timers
+            tm.Dispose()
+        Next
+        m_Timers.Clear()
+    End Sub
+
     ''' <summary>exe の横の SpJrConfig.xml（005 と 006 が読む設定）と、テストが始まる前のその中身</summary>
     Public ReadOnly ConfigFile As String = IO.Path.Combine(Application.StartupPath, "SpJrConfig.xml")
     Private ReadOnly m_Config As Byte() = IO.File.ReadAllBytes(ConfigFile)
@@ -46,14 +54,11 @@ Public Module Modal
     End Sub
 
     ''' <summary>
-    ''' テストの後始末：まだ出番の来ていない応答を取り消し、開いている画面と closed（閉じたが Dispose されていない
+    ''' テストの後始末：StopAll し、開いている画面と closed（閉じたが Dispose されていない
     ''' ダイアログ）を Dispose し、SpJrConfig.xml を元に戻す
     ''' </summary>
     Public Sub CleanUp(Optional ByVal closed As IEnumerable(Of Form) = Nothing)
-        For Each tm As Timer In m_Timers
-            tm.Dispose()
-        Next
-        m_Timers.Clear()
+        StopAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().Concat(If(closed, New Form() {})).ToList()
             f.Dispose()
         Next
