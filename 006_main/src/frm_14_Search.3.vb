@@ -89,7 +89,7 @@ Partial Public Class frm_14_Search
         Cn.ConnectionString = main.MC.Str.GetServerConnection
         Connection = Cn.ConnectionString
 
-        KensakuFILENAME = Strubg & "NarabikaeKensaku.xml"
+        KensakuFILENAME = Application.StartupPath & "\" & Strubg & "\NarabikaeKensaku.xml"
 
         ImagePath = Application.StartupPath & "\Images\"
         ImagePath2 = Application.StartupPath & "\Images\"

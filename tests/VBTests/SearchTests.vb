@@ -44,6 +44,9 @@ Public Class SearchTests
         Dim frm As New frm_14_Search
         ' 著者名 OR ISBN(10 桁・ハイフンあり → ISBN-13)
         Assert.Equal({"はらぺこねこの一週間", "星のふしぎ図鑑"}, Rows(Search(frm, False, "著者名", "宇宙", "ISBN", "4-12-345678-X")))
+        ' 一覧は Database\NarabikaeKensaku.xml の順（書名かな。かなのない本が先）
+        Dim listed As DataGrid = Search(frm, False, "書名", "の", "書名", "地図")
+        Assert.Equal({"古い地図", "はらぺこねこの一週間", "星のふしぎ図鑑"}, Enumerable.Range(0, 3).Select(Function(i) CStr(listed(i, 0))))
         ' 書名ヨミ AND 件名 AND 分類記号、ISBN 13 桁ハイフンなし、出版社、内容
         Assert.Equal({"はらぺこねこの一週間"}, Rows(Search(frm, True, "書名ヨミ", "ﾊﾗﾍﾟｺ", "件名", "ねこ", "分類記号", "91")))
         Assert.Equal({"はらぺこねこの一週間"}, Rows(Search(frm, True, "ISBN", "9784123456784")))
