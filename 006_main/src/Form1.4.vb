@@ -240,6 +240,7 @@ Partial Public Class Form1
         iXMLCount = 1
         Try
             '一覧表示用テーブルをクリア
+            Me.Grid_Search.SetDataBinding(Nothing, "")    '外してから詰めなおし、付け直したときに行を作り直させる（Mono の DataGrid はつないだまま詰めなおした表の行を作り直さない）
             If Me.tblSearch.Rows.Count > 0 Then
                 ' After the first search, tblSearch is the 検索 table of dtSet itself, and Fill
                 ' appends rows to an existing table. Clearing here keeps rows from earlier

@@ -98,6 +98,7 @@ Partial Public Class frm_14_Search
         Dim orderFlg As Integer
         Dim subName As String
 
+        Grid_Search.SetDataBinding(Nothing, "")    '外してから詰めなおし、付け直したときに行を作り直させる（Mono の DataGrid はつないだまま詰めなおした表の行を作り直さない）
         tblSearch.Rows.Clear()
         If tblSearch.Columns.Count = 0 Then
             tblSearch.Clear()
@@ -202,6 +203,7 @@ Partial Public Class frm_14_Search
             dtAdapt.Fill(dtSet, "検索")
             tblSearch = dtSet.Tables("検索")
             Grid_Search.SetDataBinding(dtSet, "検索")
+            CType(CType(BindingContext(dtSet, "検索"), CurrencyManager).List, DataView).AllowNew = False    '追加行なし（Mono の DataGrid は空の表で追加行を編集しようとして落ちる）
 
             If tblSearch.Rows.Count > 0 Then
                 Grid_Search.CaptionText = "蔵書検索　-　[ 1 / " & Format(tblSearch.Rows.Count, "#,###") & " ]"

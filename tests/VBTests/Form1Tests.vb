@@ -99,6 +99,7 @@ Public Class Form1Tests
         Tap("but_Decision")
         Assert.Contains("<Personal1>請求番号</Personal1>", File.ReadAllText(m_Sort))
         Assert.Equal({"星のふしぎ図鑑", "はらぺこねこの一週間"}, Titles())
+        Assert.Equal(2, Grid().VisibleRowCount)    ' 表だけでなく一覧にも 2 行出ている
 
         Tap("M_Button51", "but_search")
         Assert.Equal({"星のふしぎ図鑑", "はらぺこねこの一週間"}, Titles())

@@ -47,6 +47,7 @@ Public Class SearchTests
         ' 一覧は Database\NarabikaeKensaku.xml の順（書名かな。かなのない本が先）
         Dim listed As DataGrid = Search(frm, False, "書名", "の", "書名", "地図")
         Assert.Equal({"古い地図", "はらぺこねこの一週間", "星のふしぎ図鑑"}, Enumerable.Range(0, 3).Select(Function(i) CStr(listed(i, 0))))
+        Assert.Equal(3, listed.VisibleRowCount)    ' 2 度目の検索も表だけでなく一覧に出ている
         ' 書名ヨミ AND 件名 AND 分類記号、ISBN 13 桁ハイフンなし、出版社、内容
         Assert.Equal({"はらぺこねこの一週間"}, Rows(Search(frm, True, "書名ヨミ", "ﾊﾗﾍﾟｺ", "件名", "ねこ", "分類記号", "91")))
         Assert.Equal({"はらぺこねこの一週間"}, Rows(Search(frm, True, "ISBN", "9784123456784")))
@@ -56,6 +57,7 @@ Public Class SearchTests
         Assert.Empty(Rows(g))
         Assert.Equal({"条件に該当する本は、ありません"}, m_Msgs)
         Assert.Equal("蔵書検索　-　[未登録]", g.CaptionText)
+        frm.ActiveControl = g    ' 空の一覧をクリックしても落ちない
     End Sub
 
     <Fact>
