@@ -254,6 +254,7 @@ namespace WelvaLia
 				// place.
 				if ( value == null ) return;
 
+				m_bUseValue = true;
 				m_nErrorNumber = ErrorNumbers.errNoError;
 				m_strValue = value;
 				// The encoder sets the error number here. SetError has to run straight after,
@@ -261,7 +262,6 @@ namespace WelvaLia
 				CreatePattern();
 				SetError();
 				CalcBarCodeSize();
-				m_bUseValue = true;
 			}
 		}
 
@@ -2140,11 +2140,11 @@ namespace WelvaLia
 			// 太さの指定があるときの処理
 			if (nUnit == Units.Millimeter && m_nBlackRatio != 100)
 			{
-				orgex = (ex - sx)*(m_nBlackRatio - 100)/10000;
+				orgex = ex*(m_nBlackRatio - 100)/100;
 				orgsx = (float)(orgex /2);
 				orgex = orgsx - orgex;
 				sx = sx + orgex;
-				ex = ex + orgsx;
+				ex = ex + orgsx * 2;
 			}
 			RectangleF rect = new RectangleF(sx,sy,ex,ey);
 			Matrix m = new Matrix();

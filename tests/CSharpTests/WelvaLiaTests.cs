@@ -60,6 +60,7 @@ namespace CSharpTests
 			bc.QRModel = QRModels.QRModel2;
 			bc.Type = Types.QRCode;
 			bc.Element = 4;
+			bc.ValueB = Encoding.ASCII.GetBytes("BYTES");	// バイト列のあとの文字列は文字列で符号化する
 			bc.Value = "学校図書館 WelvaLia";
 			Assert.Equal("学校図書館 WelvaLia", Scan(bc.GetBitmap(), BarcodeFormat.QR_CODE));
 
