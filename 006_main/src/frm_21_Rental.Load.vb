@@ -189,7 +189,7 @@ Partial Public Class frm_21_Rental
         Select Case CInt(GuestType)
             Case 1
                 WK_DATE = DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_Stu, dtp_Now.Value)
-            Case CInt(clsGuestType.Staff)
+            Case clsGuestType.Staff
                 WK_DATE = DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_Sta, dtp_Now.Value)
             Case Else
                 WK_DATE = dtp_HenkouYotei.Value
