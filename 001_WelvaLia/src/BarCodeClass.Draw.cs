@@ -298,7 +298,7 @@ namespace WelvaLia
 			string	str = m_strNativeValue;
 			float	fx;
 
-			if( (int)m_nType <= (int)Types.UPCE && str.Length == m_nJanCharPos[(int)m_nType].Length )
+			if( m_nType <= Types.UPCE && str.Length == m_nJanCharPos[(int)m_nType].Length )
 			{
 				for( int i = 0; i < str.Length; i++ )
 				{
