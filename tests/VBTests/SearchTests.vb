@@ -62,8 +62,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub DetailColumnOpensBookDetails()
-        Dim frm As New frm_14_Search
-        Dim g As DataGrid = Search(frm, True, "書名", "星")
+        Dim g As DataGrid = Search(New frm_14_Search, True, "書名", "星")
         Dim title As String = Nothing, copies As Integer
         OnNext(Function(f) TypeOf f Is frm_Etc_BookID_Detail,
                Sub(f)
@@ -80,8 +79,7 @@ Public Class SearchTests
 
     ''' <summary>予約欄から予約画面を開き、act を行って閉じる</summary>
     Private Sub Reserve(ByVal title As String, ByVal act As Action(Of frm_Etc_Yoyaku))
-        Dim frm As New frm_14_Search
-        Dim g As DataGrid = Search(frm, True, "書名", title)
+        Dim g As DataGrid = Search(New frm_14_Search, True, "書名", title)
         OnNext(Function(f) TypeOf f Is frm_Etc_Yoyaku,
                Sub(f)
                    act(CType(f, frm_Etc_Yoyaku))
@@ -168,8 +166,7 @@ Public Class SearchTests
         Assert.Equal(0, Reserved(1, 1002))
         Assert.Equal(1, Reserved(1, 1001))
         ' 帯出禁止だけの本は予約欄で断る
-        Dim frm As New frm_14_Search
-        Dim g As DataGrid = Search(frm, True, "書名", "地図")
+        Dim g As DataGrid = Search(New frm_14_Search, True, "書名", "地図")
         Answer(DialogResult.OK, m_Msgs)
         g.CurrentCell = New DataGridCell(0, 3)
         Assert.Equal("予約できません。", m_Msgs.Last())
