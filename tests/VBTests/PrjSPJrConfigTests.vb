@@ -73,18 +73,18 @@ Public Class PrjSPJrConfigTests
         Assert.Single(m_Msgs)
         Assert.EndsWith(EXIT_MSG, m_Msgs(0))
         Assert.True(main.Visible)
-        Dim x As XmlElement = Saved()
+        Dim config As XmlElement = Saved()
         Assert.Equal("Mode RentReturn Rireki Flg_Print Flg_Yoyaku Flg_Jisseki Flg_BookName Flg_Jisseki2 Flg_SeitoName Flg_YmdRep " &
                      "Flg_Cancel Flg_StudentID PenColor Img_OK_On ConfigPass UseMstDir Flg_Wor Flg_Yayakumei RentRireki",
-                     String.Join(" ", x.ChildNodes.Cast(Of XmlElement)().Select(Function(e) e.Name)))
-        Assert.Equal("1", x("Mode").InnerText)
-        Assert.Equal("0", x("Flg_Print").InnerText)
-        Assert.Equal("1", x("Flg_Yoyaku").InnerText)
-        Assert.Equal("1", x("Flg_Yayakumei").InnerText)
-        Assert.Equal("2", x("PenColor").InnerText)
-        Assert.Equal("C:\Library\Database\", x("UseMstDir").InnerText)
+                     String.Join(" ", config.ChildNodes.Cast(Of XmlElement)().Select(Function(e) e.Name)))
+        Assert.Equal("1", config("Mode").InnerText)
+        Assert.Equal("0", config("Flg_Print").InnerText)
+        Assert.Equal("1", config("Flg_Yoyaku").InnerText)
+        Assert.Equal("1", config("Flg_Yayakumei").InnerText)
+        Assert.Equal("2", config("PenColor").InnerText)
+        Assert.Equal("C:\Library\Database\", config("UseMstDir").InnerText)
         ' 空のパスワードは全角スペース（Shift_JIS で 81 40）で書かれる
-        Assert.Equal("　", x("ConfigPass").InnerText)
+        Assert.Equal("　", config("ConfigPass").InnerText)
         Assert.Contains("81-40", BitConverter.ToString(File.ReadAllBytes(ConfigFile)))
     End Sub
 
