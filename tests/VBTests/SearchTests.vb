@@ -100,7 +100,7 @@ Public Class SearchTests
     <Fact>
     Public Sub ReserveFoundBookByCardNumberAndByName()
         Dim book As String = Nothing, name As String = Nothing, kigen As String = Nothing
-        Dim list As New List(Of String)
+        Dim reservations As New List(Of String)
         Reserve("はらぺこ",
                 Sub(y)
                     book = Ctl(Of Label)(y, "txt_BookName").Text
@@ -118,7 +118,7 @@ Public Class SearchTests
                            End Sub)
                     Click(y, "but_Search_Click")
                     For Each r As DataRow In Yoyaku(y).Rows
-                        list.Add(r("生徒氏名") & ":" & r("書名") & ":" & r("選択"))
+                        reservations.Add(r("生徒氏名") & ":" & r("書名") & ":" & r("選択"))
                     Next
                 End Sub)
         Assert.Equal("はらぺこねこの一週間", book)
@@ -126,7 +126,7 @@ Public Class SearchTests
         Assert.Equal("山田 太郎", name)
         Assert.Equal(1, Reserved(1, 1001))
         Assert.Equal(1, Reserved(1, 1002))
-        Assert.Equal({"佐藤 花子:はらぺこねこの一週間:True"}, list)
+        Assert.Equal({"佐藤 花子:はらぺこねこの一週間:True"}, reservations)
     End Sub
 
     <Fact>
