@@ -100,9 +100,8 @@ Public Class frm_00_Password
         Dim ConfigFileName As String = Application.StartupPath & "\SpJrConfig.xml"
         Dim xdoc_JrMaintain As New System.Xml.XmlDocument
         xdoc_JrMaintain.XmlResolver = Nothing
-        xdoc_JrMaintain.Load(ConfigFileName)
-
         Try
+            xdoc_JrMaintain.Load(ConfigFileName)
             Dim xElem_Main As XmlElement = xdoc_JrMaintain.DocumentElement
             Dim xElem As XmlElement = xElem_Main.FirstChild
             For lngCnt As Long = 0 To xElem_Main.ChildNodes.Count - 1
@@ -165,7 +164,7 @@ Public Class frm_00_Password
                             Else
                                 SpJrConfig.UseMstDir = ""
                             End If
-                            If SpJrConfig.UseMstDir = "Database\" Then
+                            If SpJrConfig.UseMstDir = "" Then
                                 SpJrConfig.UseMstDir = "C:\Dornenia\SpVer5\Database\"
                             End If
 
@@ -186,7 +185,7 @@ Public Class frm_00_Password
             Next lngCnt
 
             xdoc_JrMaintain = Nothing
-        Catch ex As System.Xml.XmlException
+        Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
 
@@ -279,7 +278,7 @@ Public Class frm_00_Password
 
     Private Function CheckID() As Boolean
 
-        If StrConv(txt_ID.Text.Trim, VbStrConv.Uppercase) = StrConv(SpJrConfig.ConfigPass.Trim, VbStrConv.Uppercase) Then
+        If StrConv(txt_ID.Text.Trim, VbStrConv.Uppercase) = StrConv(Trim(SpJrConfig.ConfigPass), VbStrConv.Uppercase) Then
             Return True
         Else
             Return False
