@@ -178,6 +178,9 @@ Public Class frm_00_Password
                     Case 17
                         SpJrConfig.Flg_Yayakumei = xElem.ChildNodes(0).Value
 
+                    Case 18
+                        SpJrConfig.Flg_RentRireki = xElem.ChildNodes(0).Value
+
                 End Select
 
                 xElem = xElem.NextSibling
@@ -215,6 +218,7 @@ Public Class frm_00_Password
             frm01_Jr.Mode = SpJrConfig.Mode                            '１：標準（図書室）、２：特別活動（個人貸出）
             frm01_Jr.Flg_RentReturn = SpJrConfig.Flg_RentReturn        '０：しない、１：する
             frm01_Jr.Rireki = SpJrConfig.Rireki                        '０：消さない、１：消す
+            frm01_Jr.Flg_RentRireki = SpJrConfig.Flg_RentRireki
             frm01_Jr.Flg_Print = SpJrConfig.Flg_Print
             frm01_Jr.Flg_Yoyaku = SpJrConfig.Flg_Yoyaku
             frm01_Jr.Flg_Jisseki = SpJrConfig.Flg_Jisseki
@@ -243,6 +247,7 @@ Public Class frm_00_Password
                 frm01_Jr.Mode = SpJrConfig.Mode                            '１：標準（図書室）、２：特別活動（個人貸出）
                 frm01_Jr.Flg_RentReturn = SpJrConfig.Flg_RentReturn        '０：しない、１：する
                 frm01_Jr.Rireki = SpJrConfig.Rireki                        '０：消さない、１：消す
+                frm01_Jr.Flg_RentRireki = SpJrConfig.Flg_RentRireki
                 frm01_Jr.Flg_Print = SpJrConfig.Flg_Print
                 frm01_Jr.Flg_Yoyaku = SpJrConfig.Flg_Yoyaku
                 frm01_Jr.Flg_Jisseki = SpJrConfig.Flg_Jisseki

@@ -11,7 +11,7 @@ Imports System.Xml
 ''' <summary>
 ''' This is the settings form. Each public flag property writes SpJrConfig and the matching control
 ''' when set, but its getter reads the control, so the saved XML reflects what is on screen.
-''' ConfigPass is the exception.
+''' ConfigPass, Rireki and Flg_RentRireki are the exceptions.
 ''' </summary>
 Public Class frm_01_Main
 
@@ -276,7 +276,7 @@ Public Class frm_01_Main
     Public Property Flg_RentRireki() As Long
         Set(ByVal value As Long)
             ' Flg_RentRireki and Rireki both drive Chk_RirekiOK, so whichever setter is called
-            ' last decides the box, and both getters always return the same value. The box is
+            ' last decides the box, while each getter returns its own value from SpJrConfig. The box is
             ' hidden in the designer, so the user cannot change it here.
             SpJrConfig.Flg_RentRireki = value
             Select Case value
@@ -289,11 +289,7 @@ Public Class frm_01_Main
 
         '★【２０２０/3/1】 【№１２６７】　個人実績表示を許可する場合、かつ、貸出履歴が表示できる場合に貸出履歴ＯＫ印を表示。
         Get
-            If True = Chk_RirekiOK.Checked Then
-                Return 1
-            Else
-                Return 0
-            End If
+            Return SpJrConfig.Flg_RentRireki
         End Get
     End Property
     ''' <summary>
@@ -361,11 +357,7 @@ Public Class frm_01_Main
             End Select
         End Set
         Get
-            If True = Chk_RirekiOK.Checked Then
-                Return 1
-            Else
-                Return 0
-            End If
+            Return SpJrConfig.Rireki
         End Get
     End Property
     ''' <summary>
@@ -660,7 +652,7 @@ Public Class frm_01_Main
             End If
         End Set
         Get
-            ' Unlike the flag properties, the password is read from SpJrConfig and not from a
+            ' Unlike most flag properties, the password is read from SpJrConfig and not from a
             ' control, so it changes only through this setter.
             ConfigPass = SpJrConfig.ConfigPass
         End Get
@@ -680,6 +672,7 @@ Public Class frm_01_Main
                 ' Changing Checked raises Chk_NetworkOK_CheckedChanged, which also writes
                 ' txt_UseDir.Text. It runs after the value written a few lines above, so keep this
                 ' order in mind when moving lines.
+                txt_UseDir_Backup = Value
                 Chk_NetworkOK.Checked = True
                 GB_AutoPCSearch.Enabled = True
                 GB_NonAutoPCSearch.Enabled = True
@@ -890,17 +883,19 @@ Public Class frm_01_Main
         ' Paint now, because no messages are processed until GetDomain returns.
         Me.lbl_Message.Refresh() '強制的に描画
         Me.Refresh()
-        '自動検索ボタン押下時
-        Call GetDomain()
-
-        ' CloseMainWindow returns False when the helper has no main window to close, and Kill is
-        ' the fallback.
-        If Not objProcess.CloseMainWindow() Then
-            objProcess.Kill()
-        End If
-        objProcess.Close()
-        objProcess.Dispose()
-        Me.Cursor = Cursors.Default
+        Try
+            '自動検索ボタン押下時
+            Call GetDomain()
+        Finally
+            ' CloseMainWindow returns False when the helper has no main window to close, and Kill is
+            ' the fallback.
+            If Not objProcess.CloseMainWindow() Then
+                objProcess.Kill()
+            End If
+            objProcess.Close()
+            objProcess.Dispose()
+            Me.Cursor = Cursors.Default
+        End Try
     End Sub
     ''' <summary>
     ''' ドメインを取得
@@ -913,7 +908,9 @@ Public Class frm_01_Main
         For Each OBJ_DirEnt_Child In OBJ_DirEnt.Children
             'ドメイン取得
             Call GetPCName("WinNT://" & OBJ_DirEnt_Child.Name)
+            OBJ_DirEnt_Child.Dispose()
         Next
+        OBJ_DirEnt.Dispose()
 
     End Function
     ''' <summary>
@@ -938,7 +935,9 @@ Public Class frm_01_Main
                     Me.LV_NetWorkPC.Items.Add(New ListViewItem(New String() {OBJ_DirEnt_Child.Name, Replace(IN_DOMAIN, "WinNT://", ""), IN_VER5}))
                 End If
             End If
+            OBJ_DirEnt_Child.Dispose()
         Next
+        OBJ_DirEnt_Parent.Dispose()
     End Function
 #End Region
 
@@ -1078,7 +1077,7 @@ Public Class frm_01_Main
         xml = "<?xml version='1.0' encoding='shift_jis'?>"
         xml += "<LOADCONFIG_DATA>"
         ' Each value comes from its property getter, that is, from the on-screen control, except
-        ' ConfigPass.
+        ' ConfigPass, Rireki and RentRireki.
         xml += "    <Mode>" & Mode & "</Mode>"
         xml += "    <RentReturn>" & Flg_RentReturn & "</RentReturn>"
         xml += "    <Rireki>" & Rireki & "</Rireki>"

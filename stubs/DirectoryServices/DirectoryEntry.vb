@@ -9,6 +9,7 @@
 Namespace System.DirectoryServices
 
     Public Class DirectoryEntry
+        Inherits System.ComponentModel.Component
 
         Private Const WINNT As String = "WinNT:"
         Private ReadOnly m_Path As String

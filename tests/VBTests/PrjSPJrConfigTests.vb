@@ -61,6 +61,7 @@ Public Class PrjSPJrConfigTests
 
     <Fact>
     Public Sub SaveWritesCheckedBoxesModeColourAndFolderInShiftJis()
+        SetConfig("RentRireki", "1")
         Dim main As frm_01_Main = Login("")
         Ctl(Of RadioButton)(main, "RB_School2").Checked = True
         Ctl(Of CheckBox)(main, "Chk_PrintOK").Checked = False
@@ -82,6 +83,9 @@ Public Class PrjSPJrConfigTests
         Assert.Equal("1", config("Flg_Yoyaku").InnerText)
         Assert.Equal("1", config("Flg_Yayakumei").InnerText)
         Assert.Equal("2", config("PenColor").InnerText)
+        ' 隠れた一つの箱を使う二つの履歴フラグは、読んだ値のまま別々に書かれる
+        Assert.Equal("0", config("Rireki").InnerText)
+        Assert.Equal("1", config("RentRireki").InnerText)
         Assert.Equal("C:\Library\Database\", config("UseMstDir").InnerText)
         ' 空のパスワードは全角スペース（Shift_JIS で 81 40）で書かれる
         Assert.Equal("　", config("ConfigPass").InnerText)
