@@ -20,8 +20,8 @@ Partial Public Class MyDataGrid
 
 
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
-        If Not rowSelecting Or (e.Button And MouseButtons.Left) <> MouseButtons.Left Then
-            MyBase.OnMouseMove(e)
+        If rowSelecting And (e.Button And MouseButtons.Left) = MouseButtons.Left Then
+            Return
         End If
 
         Dim ht As System.Windows.Forms.DataGrid.HitTestInfo = Me.HitTest(New System.Drawing.Point(e.X, e.Y))
