@@ -379,6 +379,7 @@ Partial Public Class Form1
                 cn.Close()
             End If
             cn.Dispose()
+            MessageBox.Show(ex.Message)
             Exit Sub
         Finally
             If cn.State <> ConnectionState.Closed Then
