@@ -27,9 +27,9 @@ Module Ctr
         Dim Ctrl As Control
         Dim bTab As Boolean
         ' Keys.Return has the same value as Keys.Enter, so every Enter passes. Direction comes
-        ' only from Shift, so Up without Shift also moves forward.
+        ' from Shift, except that Up always moves backward.
         If KeyCode = Keys.Enter Or (KeyCode = Keys.Return And Shift = True) Or KeyCode = Keys.Down Or KeyCode = Keys.Up Then
-            If Shift = False Then
+            If Shift = False And KeyCode <> Keys.Up Then
                 bTab = True
                 Ctrl = NextControl(frm, bTab)
                 If Not IsNothing(NotMoveEnterCtl) Then
