@@ -29,13 +29,13 @@ Public Class clsReSql
         ' A loan is identified by student number, book number and loan date together, so only that
         ' one loan's due date changes.
         Dim strSQL As String = "UPDATE Ｔ＿貸出 SET 返却予定日=@返却予定日" & " WHERE 生徒番号=@生徒番号 AND 登録番号=@登録番号 ANd 貸出年月日=@貸出年月日"
-        ' SQL is not created in this method. It reuses the command left by an earlier call that
-        ' assigned SQL.
+        ' SQL is created in this method from Cn, so it starts with no parameters from an earlier
+        ' call.
         Try
             '新規SqlConnection作成()
             Cn.ConnectionString = main.MC.Str.GetServerConnection()
             '●SQL文の設定を行う
-            SQL.Connection = Cn
+            SQL = Cn.CreateCommand()
             'DBｵｰﾌﾟﾝ
             Cn.Open()
             'SQLの設定
