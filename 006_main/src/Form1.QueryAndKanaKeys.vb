@@ -41,6 +41,7 @@ Partial Public Class Form1
             iXMLRCount = 1
             Dim xmlR As XmlTextReader
             xmlR = New XmlTextReader(Me.School)
+            Try
 
             Do While xmlR.Read
 
@@ -57,7 +58,9 @@ Partial Public Class Form1
 
             Loop
 
-            xmlR.Close()
+            Finally
+                xmlR.Close()
+            End Try
         End If
 
         KensakuFILENAME = Application.StartupPath & "\Database\" & "NarabikaeKensaku.xml"

@@ -70,13 +70,14 @@ Public Class frm_01_Main
         If IO.File.Exists(School) = True Then
             Dim HIKI As Integer = 1
             Dim xtr As XmlTextReader = New XmlTextReader(School)
+            Try
             Do While xtr.Read()
                 ' Elements are matched by local name at any depth, so if an element appears twice
                 ' the last value wins.
                 Select Case xtr.LocalName
                     Case "Mode"
                         ' The element text is converted to Integer, so text that is empty or not
-                        ' numeric makes the conversion throw here, outside any Try.
+                        ' numeric makes the conversion throw here; the Finally below closes the reader.
                         School_Mode = xtr.ReadString
                 End Select
                 If xtr.LocalName = "UseMstDir" Then
@@ -99,7 +100,9 @@ Public Class frm_01_Main
                     End If
                 End If
             Loop
-            xtr.Close()
+            Finally
+                xtr.Close()
+            End Try
         End If
         CreateBaseInfo()
     End Sub
@@ -161,6 +164,7 @@ Public Class frm_01_Main
         ' construction also takes effect here.
         If IO.File.Exists(School) = True Then
             Dim xtr As XmlTextReader = New XmlTextReader(School)
+            Try
             Do While xtr.Read()
                 Select Case xtr.LocalName
                     Case "Mode"
@@ -187,7 +191,9 @@ Public Class frm_01_Main
                     RentReturn_indication = xtr.ReadString
                 End If
             Loop
-            xtr.Close()
+            Finally
+                xtr.Close()
+            End Try
         End If
 
         ' A flag of 0 or a missing flag disables the button, and any other number leaves it
@@ -365,7 +371,13 @@ Public Class frm_01_Main
             ' The images must exist under Images. FileMode.Open throws if a file is missing, and
             ' that exception leaves Form1_Load, since this call is outside its Try.
             Dim fs As FileStream = New FileStream(ImagePath & "wellcome2.bmp", System.IO.FileMode.Open)
-            Dim fs2 As FileStream = New FileStream(ImagePath2, System.IO.FileMode.Open)
+            Dim fs2 As FileStream
+            Try
+                fs2 = New FileStream(ImagePath2, System.IO.FileMode.Open)
+            Catch
+                fs.Close()
+                Throw
+            End Try
 
             Pic1.Image = System.Drawing.Bitmap.FromStream(fs)
             Pic2.Image = System.Drawing.Bitmap.FromStream(fs2)
@@ -388,7 +400,13 @@ Public Class frm_01_Main
         Else
 
             Dim fs As FileStream = New FileStream(ImagePath & "wellcome.bmp", System.IO.FileMode.Open)
-            Dim fs2 As FileStream = New FileStream(ImagePath & "Medaka.bmp", System.IO.FileMode.Open)
+            Dim fs2 As FileStream
+            Try
+                fs2 = New FileStream(ImagePath & "Medaka.bmp", System.IO.FileMode.Open)
+            Catch
+                fs.Close()
+                Throw
+            End Try
 
             Pic1.Image = System.Drawing.Bitmap.FromStream(fs)
             Pic2.Image = System.Drawing.Bitmap.FromStream(fs2)
@@ -500,6 +518,7 @@ Public Class frm_01_Main
                 Color.White, _
                 mode)
             g.FillRectangle(gb, Me.ClientRectangle)
+            gb.Dispose()
         Catch ex As Exception
 
         End Try
@@ -515,6 +534,9 @@ Public Class frm_01_Main
         ' over it.
         e.Graphics.DrawString(strMsg, fntMsg, gi_base, 181, 16)
         e.Graphics.DrawString(strMsg, fntMsg, stb, 175, 10)
+        gi_base.Dispose()
+        stb.Dispose()
+        fntMsg.Dispose()
     End Sub
 
     ''' <summary>

@@ -784,7 +784,7 @@ Public Class frm_05_Map
         '運用ディレクトリ取得
         If System.IO.File.Exists(School) = True Then
             Dim cn1 As Integer = 1
-            Dim xmlReader As New System.Xml.XmlTextReader(School)
+            Using xmlReader As New System.Xml.XmlTextReader(School)
             xmlReader.XmlResolver = Nothing
             While xmlReader.Read()
 
@@ -812,7 +812,7 @@ Public Class frm_05_Map
 
             End While
             '破棄                      
-            xmlReader.Close()
+            End Using
 
         End If
 
@@ -1270,7 +1270,7 @@ Public Class frm_05_Map
         '運用ディレクトリ取得
         If System.IO.File.Exists(School) = True Then
             Dim cn1 As Integer = 1
-            Dim xmlReader As New System.Xml.XmlTextReader(School)
+            Using xmlReader As New System.Xml.XmlTextReader(School)
             xmlReader.XmlResolver = Nothing
             While xmlReader.Read()
 
@@ -1296,7 +1296,7 @@ Public Class frm_05_Map
 
             End While
             '破棄                      
-            xmlReader.Close()
+            End Using
 
         End If
 

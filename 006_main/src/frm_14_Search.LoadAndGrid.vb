@@ -54,7 +54,7 @@ Partial Public Class frm_14_Search
         If System.IO.File.Exists(School) = True Then
             Dim i As Integer = 1
 
-            Dim xmlRd5 As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(School)
+            Using xmlRd5 As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(School)
             While xmlRd5.Read()
 
                 Dim str As String = xmlRd5.LocalName
@@ -76,7 +76,7 @@ Partial Public Class frm_14_Search
                 End If
 
             End While
-            xmlRd5.Close()
+            End Using
 
         End If
 

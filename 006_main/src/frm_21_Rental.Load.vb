@@ -145,7 +145,7 @@ Partial Public Class frm_21_Rental
     ''' <remarks>ファイルがなければ設定は既定値のまま。接続文字列は My.Settings から。</remarks>
     Private Sub ReadXml()
         If System.IO.File.Exists(School) = True Then
-            Dim M_R As New XmlTextReader(School)
+            Using M_R As New XmlTextReader(School)
             M_R.XmlResolver = Nothing
             Do While M_R.Read
                 Select Case M_R.LocalName
@@ -161,7 +161,7 @@ Partial Public Class frm_21_Rental
                         Flg_Yayakumei = M_R.ReadString
                 End Select
             Loop
-            M_R.Close()
+            End Using
         End If
 
         m_Connection = MC.Str.GetServerConnection()

@@ -101,6 +101,7 @@ Public Class frm_22_Rireki
         If File.Exists(TenkenFILENAME) Then
             Ans = 1
             XML型TextREAD = New XmlTextReader(TenkenFILENAME)
+            Try
             ' Clearing the resolver stops the reader from fetching external DTDs or entities while
             ' parsing the settings file.
             XML型TextREAD.XmlResolver = Nothing
@@ -117,7 +118,9 @@ Public Class frm_22_Rireki
                     Flg_SeitoName = XML型TextREAD.ReadString()
                 End If
             End While
-            XML型TextREAD.Close()
+            Finally
+                XML型TextREAD.Close()
+            End Try
         End If
 
         Connection = main.MC.Str.GetServerConnection()

@@ -78,7 +78,7 @@ Public Class frm_25_Kojinn
         If File.Exists(TenkenFILENAME) Then
 
             i2 = 1
-            Dim xtr As XmlTextReader = New XmlTextReader(TenkenFILENAME)
+            Using xtr As XmlTextReader = New XmlTextReader(TenkenFILENAME)
             While xtr.Read
                 'エレメント名を表示
                 If (xtr.LocalName = "Mode") Then
@@ -91,7 +91,7 @@ Public Class frm_25_Kojinn
                     Flg_BookName = xtr.ReadString
                 End If
             End While
-            xtr.Close()
+            End Using
         End If
 
         Connection = MC.Str.GetServerConnection
@@ -1539,7 +1539,7 @@ Public Class frm_25_Kojinn
         If File.Exists(TenkenFILENAME) Then
 
             i2 = 1
-            Dim xtr As XmlTextReader = New XmlTextReader(TenkenFILENAME)
+            Using xtr As XmlTextReader = New XmlTextReader(TenkenFILENAME)
             While xtr.Read
                 'エレメント名を表示
                 If (xtr.LocalName = "Mode") Then
@@ -1552,7 +1552,7 @@ Public Class frm_25_Kojinn
                     Flg_BookName = xtr.ReadString
                 End If
             End While
-            xtr.Close()
+            End Using
         End If
     End Sub
 End Class

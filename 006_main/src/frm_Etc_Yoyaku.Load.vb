@@ -56,7 +56,7 @@ Partial Public Class frm_Etc_Yoyaku
             ' Flg_Yayakumei is not read on this path. When the file is missing, the earlier values
             ' are kept.
             If System.IO.File.Exists(School) Then
-                Dim xmlr As New System.Xml.XmlTextReader(School)
+                Using xmlr As New System.Xml.XmlTextReader(School)
                 While xmlr.Read()
                     If xmlr.LocalName = "Mode" Then
                         '動作モード = [1:個別処理／2:一括処理]
@@ -70,7 +70,7 @@ Partial Public Class frm_Etc_Yoyaku
                         Flg_SeitoName = CInt(xmlr.ReadString)
                     End If
                 End While
-                xmlr.Close()
+                End Using
             End If
 
             '-------------------------------------------------
@@ -123,7 +123,7 @@ Partial Public Class frm_Etc_Yoyaku
         Me.KeyPreview = True
 
         If System.IO.File.Exists(School) Then
-            Dim xmlr As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(School)
+            Using xmlr As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(School)
             While xmlr.Read()
                 If xmlr.LocalName = "Mode" Then
                     '動作モード = [1:個別処理／2:一括処理]
@@ -142,7 +142,7 @@ Partial Public Class frm_Etc_Yoyaku
                 End If
 
             End While
-            xmlr.Close()
+            End Using
         End If
 
         ' Connection keeps a copy of this string for Label, which opens its own connection.
