@@ -68,11 +68,13 @@ Partial Public Class frm_13_Search
         sSQL = sSQL & "Ｔ＿図書詳細.書名, " & vbCrLf
         sSQL = sSQL & "Ｔ＿図書詳細.著者名, " & vbCrLf
         sSQL = sSQL & "Ｔ＿図書詳細.出版社, " & vbCrLf
-        If Flg_Yoyaku = 1 Then
-            sSQL = sSQL & "('" & ImagePath & "Zoom.jpg'), " & vbCrLf
-        End If
         sSQL = sSQL & "Ｔ＿図書詳細.ID, " & vbCrLf
         sSQL = sSQL & "Ｑ＿貸出可能冊数.帯出禁止カウント, "
+        sSQL = sSQL & "Ｑ＿貸出可能冊数.貸出可能冊数, " & vbCrLf
+        sSQL = sSQL & "Ｑ＿貸出可能冊数.蔵書数, " & vbCrLf
+        sSQL = sSQL & "Ｑ＿貸出可能冊数.貸出冊数, " & vbCrLf
+        sSQL = sSQL & "Ｔ＿図書.除籍フラグ, " & vbCrLf
+        sSQL = sSQL & "Ｔ＿図書.不明図書フラグ, " & vbCrLf
 
         sSQL = sSQL & "Ｔ＿図書詳細.書名かな, " & vbCrLf
         sSQL = sSQL & "Ｔ＿図書詳細.著者名かな " & vbCrLf
@@ -101,7 +103,7 @@ Partial Public Class frm_13_Search
             If Not (cn Is Nothing) Then
                 cn.Close()
             End If
-            CreateGrid_editingList = ex.Message
+            CreateGrid_editingList = Err.Number
         Finally
             '        Datenbankverbindung prüfen und ggf. trennen
             If Not (cn Is Nothing) Then
@@ -127,7 +129,7 @@ Partial Public Class frm_13_Search
 
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 9 Then
-                e.Handled = True
+                If e.KeyChar <> vbBack Then e.Handled = True
                 txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 10))
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
@@ -138,7 +140,7 @@ Partial Public Class frm_13_Search
             End If
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 9 Then
-                txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 9))
+                txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 10))
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
             '書名･著者名
@@ -146,7 +148,7 @@ Partial Public Class frm_13_Search
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 254 Then
-                txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 254))
+                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 254)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
             'ヨミ
@@ -217,15 +219,15 @@ Partial Public Class frm_13_Search
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 499 Then
-                txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 499))
+                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 499)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
             '備考
         ElseIf sKey = "備考" Or sKey = "付記" Then
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
-            If objEncode.GetByteCount(txt_start1.Text) > 6 Then
-                txt_start1.Text = New String(objEncode.GetChars(objEncode.GetBytes(txt_start1.Text), 0, 6))
+            If objEncode.GetByteCount(txt_start1.Text) > 49 Then
+                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 49)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
 
