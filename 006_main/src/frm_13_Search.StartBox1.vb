@@ -68,7 +68,7 @@ Partial Public Class frm_13_Search
                 ' With 255 bytes kept, the box holds up to 255 half-width or 127 full-width
                 ' characters.
                 If Enc.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start1.Text), 0, 255))
+                    txt_start1.Text = CutByBytes(Enc, txt_start1.Text, 255)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -157,9 +157,9 @@ Partial Public Class frm_13_Search
             Case "内容", "件名"
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start1.Text) > 499 Then
-                    ' This item keeps 499 bytes, one fewer than the 255-byte items' pattern of
+                    ' This item keeps up to 499 bytes, one fewer than the 255-byte items' pattern of
                     ' count-plus-one would give.
-                    txt_start1.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start1.Text), 0, 499))
+                    txt_start1.Text = CutByBytes(Enc, txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
@@ -223,9 +223,9 @@ Partial Public Class frm_13_Search
                 ' At KeyPress time the Text does not yet contain the key being pressed, so this
                 ' count covers only what was already typed.
                 If Enc.GetByteCount(txt_start2.Text) > 9 Then
-                    ' Discarding the key stops the box from growing once it already holds more
-                    ' than 9 bytes.
-                    e.Handled = True
+                    ' Discarding any key other than Backspace stops the box from growing once it
+                    ' already holds more than 9 bytes.
+                    e.Handled = (e.KeyChar <> vbBack)
                     txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 10))
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
@@ -236,7 +236,7 @@ Partial Public Class frm_13_Search
                 End If
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 9 Then
-                    txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 9))
+                    txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 10))
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名", "副書名", "叢書名", "著者名"
@@ -244,7 +244,7 @@ Partial Public Class frm_13_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 254))
+                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -304,14 +304,14 @@ Partial Public Class frm_13_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 499))
+                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
-                If Enc.GetByteCount(txt_start2.Text) > 6 Then
-                    txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 6))
+                If Enc.GetByteCount(txt_start2.Text) > 49 Then
+                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"
