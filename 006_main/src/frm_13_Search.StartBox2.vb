@@ -63,10 +63,10 @@ Partial Public Class frm_13_Search
                 '桁数を制限する（１２７文字全角にする）
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start2.Text)
-                ' 254 bytes is 127 full-width characters. Longer text is cut to its first 255
-                ' bytes.
+                ' 254 bytes is 127 full-width characters. Longer text is cut to whole characters
+                ' within 255 bytes.
                 If buf > 254 Then
-                    txt_start2.Text = enc.GetChars(enc.GetBytes(txt_start2.Text), 0, 255)
+                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 255)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -174,7 +174,7 @@ Partial Public Class frm_13_Search
                 buf = enc.GetByteCount(txt_start2.Text)
                 ' The limit is 499 bytes, in both the test and the cut.
                 If buf > (500 - 1) Then
-                    txt_start2.Text = enc.GetChars(enc.GetBytes(txt_start2.Text), 0, 500 - 1)
+                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 500 - 1)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
@@ -252,10 +252,10 @@ Partial Public Class frm_13_Search
                 '桁数を制限する（データはNumber型だから　１０桁以上を承認できないっぽい）
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
-                ' Text does not yet hold the pressed key. Once it is over 9 bytes, the key is
-                ' dropped and Text is cut to its first 10 bytes.
+                ' Text does not yet hold the pressed key. Once it is over 9 bytes, any key other
+                ' than Backspace is dropped and Text is cut to its first 10 bytes.
                 If buf > 9 Then
-                    e.Handled = True
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 10)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -269,8 +269,8 @@ Partial Public Class frm_13_Search
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > 9 Then
-                    ' Here the cut is to 9 bytes, equal to the limit in the test.
-                    txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 9)
+                    ' Here the cut is to 10 bytes, the length of a full date such as 2020/01/01.
+                    txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 10)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名", "副書名", "叢書名", "著者名"
@@ -283,7 +283,7 @@ Partial Public Class frm_13_Search
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > 254 Then
                     ' 254 bytes is 127 full-width characters.
-                    txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 254)
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -367,17 +367,16 @@ Partial Public Class frm_13_Search
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > (500 - 1) Then
-                    txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 500 - 1)
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 500 - 1)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
                 txt_start3.ImeMode = System.Windows.Forms.ImeMode.Hiragana  '全角
-                '桁数を制限する（３文字全角にする）
+                '桁数を制限する
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
-                ' 6 bytes is three full-width characters, matching the hiragana IME set above.
-                If buf > 6 Then
-                    txt_start3.Text = enc.GetChars(enc.GetBytes(txt_start3.Text), 0, 6)
+                If buf > 49 Then
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 49)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "除籍番号"
@@ -418,4 +417,12 @@ Partial Public Class frm_13_Search
                 End If
         End Select
     End Sub
+
+    Private Function CutByBytes(ByVal enc As System.Text.Encoding, ByVal s As String, ByVal maxBytes As Integer) As String
+        Dim n As Integer = s.Length
+        Do While n > 0 AndAlso enc.GetByteCount(s.Substring(0, n)) > maxBytes
+            n -= 1
+        Loop
+        Return s.Substring(0, n)
+    End Function
 End Class
