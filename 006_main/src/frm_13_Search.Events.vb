@@ -80,7 +80,11 @@ Partial Public Class frm_13_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim objSJISEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If objSJISEncoding.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = New String(objSJISEncoding.GetChars(objSJISEncoding.GetBytes(txt_start3.Text), 0, 255))
+                    Dim strCut As String = txt_start3.Text
+                    Do While objSJISEncoding.GetByteCount(strCut) > 255
+                        strCut = strCut.Substring(0, strCut.Length - 1)
+                    Loop
+                    txt_start3.Text = strCut
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -181,7 +185,7 @@ Partial Public Class frm_13_Search
             Case "内容", "件名"
                 Dim objSJISEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If objSJISEncoding.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = New String(objSJISEncoding.GetChars(objSJISEncoding.GetBytes(txt_start3.Text), 0, 499))
+                    txt_start3.Text = CutByBytes(objSJISEncoding, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
@@ -418,7 +422,7 @@ Partial Public Class frm_13_Search
         strSQL = "SELECT ID, "
         strSQL = strSQL & "帯出禁止フラグ "
         strSQL = strSQL & "FROM Ｔ＿図書詳細 "
-        strSQL = strSQL & "WHERE 帯出禁止フラグ = TRUE AND "
+        strSQL = strSQL & "WHERE 帯出禁止フラグ = 1 AND "
         strSQL = strSQL & "ID = " & IN_BOOK_ID
 
         ' The Finally block closes the reader and the connection on every path.
@@ -440,7 +444,7 @@ Partial Public Class frm_13_Search
         Catch ex As Exception
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
-            Return ex.Message
+            Throw
         Finally
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
@@ -484,7 +488,7 @@ Partial Public Class frm_13_Search
         Catch ex As Exception
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
-            Return ex.Message
+            Throw
         Finally
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
@@ -528,7 +532,7 @@ Partial Public Class frm_13_Search
         Catch ex As Exception
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
-            Return ex.Message
+            Throw
         Finally
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
@@ -570,7 +574,7 @@ Partial Public Class frm_13_Search
         Catch ex As Exception
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
-            Return ex.Message
+            Throw
         Finally
             If Not dr Is Nothing Then dr.Close()
             If Not objCn Is Nothing Then objCn.Close()
