@@ -104,23 +104,23 @@ Partial Public Class frm_13_Search
 
         sSelect = sSelect & "Ｔ＿図書.登録番号,"
         sSelect = sSelect & "Ｔ＿図書詳細.ID,"
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.書名),'',Ｔ＿図書詳細.書名),"
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.書名かな),'',Ｔ＿図書詳細.書名かな),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.書名,''),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.書名かな,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.著者名),'',Ｔ＿図書詳細.著者名),"
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.著者名かな),'',Ｔ＿図書詳細.著者名かな),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.著者名,''),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.著者名かな,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.叢書名等),'',Ｔ＿図書詳細.叢書名等),"
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.叢書名等かな),'',Ｔ＿図書詳細.叢書名等かな),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.叢書名等,''),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.叢書名等かな,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.出版社),'',Ｔ＿図書詳細.出版社),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.出版社,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書.保管場所),'',Ｔ＿図書.保管場所),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書.保管場所,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書詳細.内容紹介),'',Ｔ＿図書詳細.内容紹介),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書詳細.内容紹介,''),"
 
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書.請求番号),'',Ｔ＿図書.請求番号),"
-        sSelect = sSelect & "IIF(ISNULL(Ｔ＿図書.分類記号),'',Ｔ＿図書.分類記号) "
+        sSelect = sSelect & "ISNULL(Ｔ＿図書.請求番号,''),"
+        sSelect = sSelect & "ISNULL(Ｔ＿図書.分類記号,'') "
 
         sSelect = sSelect & "FROM Ｔ＿図書 "
         sSelect = sSelect & "LEFT JOIN Ｔ＿図書詳細 ON Ｔ＿図書.ID = Ｔ＿図書詳細.ID "
