@@ -23,7 +23,6 @@ Partial Public Class frm_14_Search
                 Me.txt_start1.Visible = False
                 Me.lbl_start.Visible = False
                 Me.txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                Me.txt_start2.ImeMode = Windows.Forms.ImeMode.Off
             Case "登録番号", "出版年", "頁数", "大きさ", "本体価格", "受入金額", "除籍番号", "未点検回数"
                 Me.txt_Date1.Visible = False
                 Me.txt_start1.Visible = True
@@ -33,7 +32,6 @@ Partial Public Class frm_14_Search
                 Me.txt_start1.Width = 144
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                Me.txt_start2.ImeMode = Windows.Forms.ImeMode.Off
             Case "受入日", "不明日", "除籍日"
                 Me.txt_Date1.Visible = True
                 Me.lbl_3.Visible = True
@@ -61,7 +59,6 @@ Partial Public Class frm_14_Search
                 Me.cob_start1.Width = 200
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode = Windows.Forms.ImeMode.KatakanaHalf
-                Me.txt_start2.ImeMode = Windows.Forms.ImeMode.KatakanaHalf
             Case "ISBN"
                 Me.txt_Date1.Visible = False
                 Me.txt_start1.Width = 234
@@ -72,7 +69,6 @@ Partial Public Class frm_14_Search
                 Me.cob_start1.Width = 200
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                Me.txt_start2.ImeMode = Windows.Forms.ImeMode.Off
             Case Else
                 Me.txt_Date1.Visible = False
                 Me.txt_start1.Width = 234
@@ -83,7 +79,6 @@ Partial Public Class frm_14_Search
                 Me.cob_start1.Width = 200
                 Me.lbl_start.Visible = True
                 Me.txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
-                Me.txt_start2.ImeMode = Windows.Forms.ImeMode.Hiragana
         End Select
 
     End Sub
@@ -157,7 +152,6 @@ Partial Public Class frm_14_Search
                 Me.cob_start2.Visible = False
                 Me.cob_start2.Width = 200
                 Me.lbl_start.Visible = True
-                Me.txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
                 Me.txt_start2.ImeMode = Windows.Forms.ImeMode.Hiragana
         End Select
 
@@ -317,6 +311,7 @@ Partial Public Class frm_14_Search
                     cn.Close()
                 End If
 
+                MessageBox.Show(ex.Message)
                 Return ex.Message
 
             Finally
