@@ -395,10 +395,8 @@ Partial Public Class frm_14_Search
 
         If Ws_Where0 <> "" Then
             If Ws_Wheresub1 <> "" Then
-                Ws_Where0 = Ws_Where0.Replace("(", "")
-                Ws_Where0 = Ws_Where0.Replace(")", "")
-                Ws_Wheresub1 = Ws_Wheresub1.Replace("(", "")
-                Ws_Wheresub1 = Ws_Wheresub1.Replace(")", "")
+                Ws_Where0 = Ws_Where0.Trim()
+                Ws_Wheresub1 = Ws_Wheresub1.Trim()
                 Ws_WhereMain += "(" & Ws_Where0 & " OR " & Ws_Wheresub1 & ") "
                 If Ws_Where1 <> "" Or Ws_Where2 <> "" Then
                     Ws_WhereMain += SearchKey(0).SearchItemJoin
@@ -411,10 +409,8 @@ Partial Public Class frm_14_Search
         End If
         If Ws_Where1 <> "" Then
             If Ws_Wheresub2 <> "" Then
-                Ws_Where1 = Ws_Where1.Replace("(", "")
-                Ws_Where1 = Ws_Where1.Replace(")", "")
-                Ws_Wheresub2 = Ws_Wheresub2.Replace("(", "")
-                Ws_Wheresub2 = Ws_Wheresub2.Replace(")", "")
+                Ws_Where1 = Ws_Where1.Trim()
+                Ws_Wheresub2 = Ws_Wheresub2.Trim()
                 Ws_WhereMain += "(" & Ws_Where1 & " OR " & Ws_Wheresub2 & ") "
                 If Ws_Where2 <> "" Then
                     Ws_WhereMain += SearchKey(1).SearchItemJoin
@@ -427,10 +423,8 @@ Partial Public Class frm_14_Search
         End If
         If Ws_Where2 <> "" Then
             If Ws_Wheresub3 <> "" Then
-                Ws_Where2 = Ws_Where2.Replace("(", "")
-                Ws_Where2 = Ws_Where2.Replace(")", "")
-                Ws_Wheresub3 = Ws_Wheresub3.Replace("(", "")
-                Ws_Wheresub3 = Ws_Wheresub3.Replace(")", "")
+                Ws_Where2 = Ws_Where2.Trim()
+                Ws_Wheresub3 = Ws_Wheresub3.Trim()
                 Ws_WhereMain += "(" & Ws_Where2 & " OR " & Ws_Wheresub3 & ") "
             Else
                 Ws_WhereMain += Ws_Where2
