@@ -215,6 +215,7 @@ Partial Public Class frm_14_Search
 
         Catch ex As Exception
             If cn IsNot Nothing Then cn.Close()
+            MsgBox("検索に失敗しました" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "エラー")
             Exit Function
 
         Finally
@@ -233,7 +234,7 @@ Partial Public Class frm_14_Search
                 End If
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 9 Then
-                    e.Handled = True
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 10)) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
@@ -250,7 +251,7 @@ Partial Public Class frm_14_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 254)) 'テキスト中の一部を抽出する
+                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 254) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ" 'カタカナ255
@@ -309,14 +310,14 @@ Partial Public Class frm_14_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 499)) 'テキスト中の一部を抽出する
+                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 499) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
-                If sjisEnc.GetByteCount(txt_start1.Text) > 6 Then
-                    txt_start1.Text = New String(sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 6)) 'テキスト中の一部を抽出する
+                If sjisEnc.GetByteCount(txt_start1.Text) > 49 Then
+                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 49) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "除籍番号"
