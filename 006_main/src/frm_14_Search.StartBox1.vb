@@ -72,7 +72,11 @@ Partial Public Class frm_14_Search
                 ' In Shift_JIS, full-width characters take two bytes and half-width ones take one.
                 ' A 255-byte cut is therefore about 127 kanji, or 255 half-width characters.
                 If sjis.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start1.Text), 0, 255))
+                    Dim cut As String = txt_start1.Text
+                    Do While sjis.GetByteCount(cut) > 255
+                        cut = cut.Substring(0, cut.Length - 1)
+                    Loop
+                    txt_start1.Text = cut
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -157,9 +161,9 @@ Partial Public Class frm_14_Search
                 End If
             Case "内容", "件名"
                 sjis = Encoding.GetEncoding("Shift_Jis")
-                ' The cut keeps 499 bytes, which holds up to 249 full-width characters.
+                ' The cut keeps up to 499 bytes, which holds up to 249 full-width characters.
                 If sjis.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start1.Text), 0, 499))
+                    txt_start1.Text = CutByBytes(sjis, txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
@@ -223,9 +227,9 @@ Partial Public Class frm_14_Search
                 End If
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 9 Then
-                    ' Once the box holds more than 9 bytes, the pending key is dropped and the
-                    ' text is cut to its first 10 bytes.
-                    e.Handled = True
+                    ' Once the box holds more than 9 bytes, the pending key other than Backspace
+                    ' is dropped and the text is cut to its first 10 bytes.
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     txt_start2.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 10))
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
@@ -244,7 +248,7 @@ Partial Public Class frm_14_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 254))
+                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -304,14 +308,14 @@ Partial Public Class frm_14_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 499))
+                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
-                If sjis.GetByteCount(txt_start2.Text) > 6 Then
-                    txt_start2.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 6))
+                If sjis.GetByteCount(txt_start2.Text) > 49 Then
+                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"
