@@ -71,10 +71,9 @@ Handles txt_start3.Validated
             Case "書名", "副書名", "叢書名", "著者名"
                 '文字数チェック '文字数制限
                 enc = Encoding.GetEncoding("Shift_Jis")
-                ' 255 bytes hold 255 half-width characters, or 127 full-width ones plus 1 byte.
+                ' 255 bytes hold 255 half-width characters, or 127 full-width ones.
                 If enc.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = New String(enc.GetChars _
-                                                   (enc.GetBytes(txt_start3.Text), 0, 255))
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 255)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -176,11 +175,10 @@ Handles txt_start3.Validated
                 End If
             Case "内容", "件名"
                 enc = Encoding.GetEncoding("Shift_Jis")
-                ' These fields keep 499 bytes, one fewer than the 500-byte cut used for the
+                ' These fields keep up to 499 bytes, one fewer than the 500-byte cut used for the
                 ' neighbouring limits.
                 If enc.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = New String(enc.GetChars _
-                                                   (enc.GetBytes(txt_start3.Text), 0, 499))
+                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
@@ -432,7 +430,7 @@ Handles txt_start3.Validated
         sql = "SELECT ID, "
         sql &= "帯出禁止フラグ "
         sql &= "FROM Ｔ＿図書詳細 "
-        sql &= "WHERE 帯出禁止フラグ = TRUE AND "
+        sql &= "WHERE 帯出禁止フラグ = 1 AND "
         sql &= "ID = @ID"                                           '帯出中止図書のID'
         ' A Double value passed through AddWithValue is sent to the server as a float parameter.
         MyCommand.Parameters.AddWithValue("@ID", IN_BOOK_ID)
@@ -462,7 +460,7 @@ Handles txt_start3.Validated
                 MyConnection.Close()
             End If
 
-            Kintai = ex.Message
+            Kintai = False
         Finally
 
             If Not (reader Is Nothing) Then
@@ -520,7 +518,7 @@ Handles txt_start3.Validated
             End If
 
 
-            ID_Syousai = CInt(ex.Message)
+            ID_Syousai = 0
         Finally
 
             If Not (reader Is Nothing) Then
@@ -574,7 +572,7 @@ Handles txt_start3.Validated
                 MyConnection.Close()
             End If
 
-            Kasidasi_Count = CInt(ex.Message)
+            Kasidasi_Count = 0
         Finally
             If Not (reader Is Nothing) Then
                 reader.Close()
@@ -625,7 +623,7 @@ Handles txt_start3.Validated
             End If
 
 
-            Count = CInt(ex.Message)
+            Count = -1
         Finally
             If Not (reader Is Nothing) Then
                 reader.Close()
