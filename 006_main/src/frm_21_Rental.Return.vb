@@ -449,7 +449,7 @@ Partial Public Class frm_21_Rental
                     m_strBeforeSimei = "*クラス貸出*"
                 Else
                     Label1.Text = txt_Simei.Text
-                    Label1.Text = m_strBeforeSimei
+                    m_strBeforeSimei = txt_Simei.Text
                     m_strBeforeSimei = Label1.Text
                 End If
                 Label2.Text = "さんが"
@@ -492,10 +492,12 @@ Partial Public Class frm_21_Rental
             stw = New System.IO.StreamWriter(Application.StartupPath & "\" & "SPJr_ERR.txt", True, System.Text.Encoding.Default)
             stw.Write(strMsg)
             stw.Close()
+            MessageBox.Show(ex.ToString & " :DataSetHenkyaku")
 
             If Cn.State = ConnectionState.Open Then
                 Cn.Close()
             End If
+            DataSetHenkyaku = False
             Exit Function
         Finally
             If Cn.State = ConnectionState.Open Then
