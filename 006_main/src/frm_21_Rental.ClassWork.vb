@@ -143,6 +143,11 @@ Partial Public Class frm_21_Rental
                 txt_KojinKasidasi.Text = Reader.Item("登録番号のカウント")
             End If
         Catch ex As Exception
+            txt_KojinKasidasi.Text = 0
+            Dim strErrorLog As String = vbCrLf & vbCrLf & Now() & ":" & ex.ToString & " :Class_Count"
+            Dim SW As New System.IO.StreamWriter(Application.StartupPath & "\" & "SPJr_ERR.txt", True, System.Text.Encoding.Default)
+            SW.Write(strErrorLog)
+            SW.Close()
             If Reader IsNot Nothing Then
                 Reader.Close()
             End If
@@ -399,9 +404,9 @@ Partial Public Class frm_21_Rental
         SQL.Parameters.AddWithValue("@Class", If(IN_Class, ""))
 
         If m_gBaseInfo.RentalResultsIndication = 0 Or m_gBaseInfo.RentalResultsIndication = 1 Then
-            ' The due-date test here is strictly after today, and WK1's is strictly before. While
-            ' this filter applies, a loan due today appears in neither list.
-            strSQLselect = strSQLselect + "AND Ｔ＿貸出.貸出中フラグ=1 AND Ｔ＿貸出.返却予定日 > '" & Format(Now, "yyyy/MM/dd") & "' "
+            ' The due-date test here is today or later, and WK1's is strictly before. While
+            ' this filter applies, a loan due today appears in this list.
+            strSQLselect = strSQLselect + "AND Ｔ＿貸出.貸出中フラグ=1 AND Ｔ＿貸出.返却予定日 >= '" & Format(Now, "yyyy/MM/dd") & "' "
         End If
 
         '---------------------
