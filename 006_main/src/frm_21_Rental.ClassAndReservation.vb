@@ -92,12 +92,13 @@ Partial Public Class frm_21_Rental
         strSQL = strSQL & "AND (Ｔ＿貸出.貸出年月日='" & Format(CDate(STR_DATES_RENTAL), "yyyy/MM/dd") & "' "
         strSQL = strSQL & "OR Ｔ＿貸出.返却年月日='" & Format(CDate(STR_DATES_RENTAL), "yyyy/MM/dd") & "') "
 
-        strSQL = strSQL & "AND Ｔ＿貸出.貸出中フラグ=0 "
+        strSQL = strSQL & "AND (Ｔ＿貸出.貸出中フラグ=0 "
 
         '貸出中の本を表示
         If m_gBaseInfo.RentalResultsIndication = 0 Then
             strSQL = strSQL & "OR Ｔ＿貸出.貸出中フラグ=1 "
         End If
+        strSQL = strSQL & ") "
 
         Dim StrWhere_WK As String = "" '追加　2019/06/30,2020/04/15
 
@@ -412,7 +413,10 @@ Partial Public Class frm_21_Rental
                 If m_gBaseInfo.ReserveIndicationFlag = True Then
                     'クラスはそのままだが、
                     '出席番号の右側に表示
-                    If Junban(CDbl(CStr(sdrReader("登録番号"))), CDbl(m_strBeforeGuest)) = True Then
+                    Dim strShomei As String = CStr(sdrReader("書名"))
+                    Dim strBango As String = CStr(sdrReader("登録番号"))
+                    sdrReader.Close()
+                    If Junban(CDbl(strBango), CDbl(m_strBeforeGuest)) = True Then
                         ' With ReserveIndication 0 only message 31 is shown. With 1 the title and
                         ' registration number are added. Other values leave Mssage as it is, yet
                         ' still return True.
@@ -426,10 +430,10 @@ Partial Public Class frm_21_Rental
                                 ' Titles longer than 16 characters are cut to their first 15. A
                                 ' 20-character title shows 15 characters, while a 16-character
                                 ' title shows in full.
-                                If Len(CStr(sdrReader("書名"))) > 16 Then
-                                    Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(sdrReader("書名")).Substring(0, 15) & " / " & CStr(sdrReader("登録番号"))
+                                If Len(strShomei) > 16 Then
+                                    Mssage.Text = m_LOCAL_MSG(31) & "/ " & strShomei.Substring(0, 15) & " / " & strBango
                                 Else
-                                    Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(sdrReader("書名")) & " / " & CStr(sdrReader("登録番号"))
+                                    Mssage.Text = m_LOCAL_MSG(31) & "/ " & strShomei & " / " & strBango
                                 End If
                                 Chenge_Color(4)
                             Case Else
