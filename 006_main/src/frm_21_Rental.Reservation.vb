@@ -213,6 +213,7 @@ Partial Public Class frm_21_Rental
             End If
 
         Finally
+            SQL.Parameters.Clear()
             If Cn.State = ConnectionState.Open Then
                 Cn.Close()
             End If
@@ -651,6 +652,7 @@ Partial Public Class frm_21_Rental
         ' txt_BooksCode.
         flg = m_clsResql.Joseki(m_strBeforeBookNo, m_Connection, Nothing)
         If flg Then
+            m_strBeforeGuest = Me.txt_GuestCode.Text
             '成功
             Mssage.Text = ""
             Mssage.Text = m_LOCAL_MSG(20)
@@ -673,7 +675,6 @@ Partial Public Class frm_21_Rental
                 End If
             End If
             '<<2006.01.10 Mod End>>
-            m_strBeforeGuest = Me.txt_GuestCode.Text
             Me.txt_BooksCode.Text = ""
             Me.lbl_BookName.Text = ""
             Me.lbl_Seikyu.Text = ""
