@@ -562,9 +562,9 @@ Partial Public Class frm_21_Rental
         TC = 1                              ' TimerReset(タイマー有効、リセット)
 
         ' The loan is first marked returned through MC.Str.GetServerConnection, then every row for
-        ' this book number is deleted through m_Connection_Kanendo. M_H logs and swallows its own
-        ' errors, so the delete still runs when the update failed.
-        M_H(BookNo, MC.Str.GetServerConnection)
+        ' this book number is deleted through m_Connection_Kanendo. M_H logs its own errors and
+        ' does not return True, and then nothing is deleted.
+        If Not CBool(M_H(BookNo, MC.Str.GetServerConnection)) Then Return False
 
         Kanendo_Henkyaku = False
 
@@ -620,8 +620,8 @@ Partial Public Class frm_21_Rental
 
             txt_BooksCode.Focus()                               ' カーソルセット
 
-            ' True only when the delete ran and the screen was updated. The outcome of M_H does
-            ' not affect the result.
+            ' True only when the delete ran and the screen was updated. A failed M_H returns
+            ' False before the delete.
             Kanendo_Henkyaku = True
 
         Catch ex As Exception
@@ -666,12 +666,14 @@ Partial Public Class frm_21_Rental
             SQL.Parameters.AddWithValue("@HenkyakuBi", " " & Nitiji_K)
 
             SQL.ExecuteNonQuery()
+            M_H = True
 
         Catch ex As Exception
             Dim Msgs As String = vbCrLf & vbCrLf & Now & ":" & ex.ToString & " :" & "M_H"
             Dim stw As New System.IO.StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
             stw.Write(Msgs)
             stw.Close()
+            MessageBox.Show(ex.ToString & " :M_H")
 
             '_コネクションのクローズ
             If Cn.State = ConnectionState.Open Then
