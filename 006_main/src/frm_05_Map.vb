@@ -178,7 +178,9 @@ Public Class frm_05_Map
             e.Handled = True
         End If
         If IsHalf(txt_No.Text) = False Then
+            Dim CaretPos As Integer = StrConv(txt_No.Text.Substring(0, txt_No.SelectionStart), VbStrConv.Narrow).Length
             txt_No.Text = StrConv(txt_No.Text, VbStrConv.Narrow)
+            txt_No.SelectionStart = CaretPos
         End If
 
         Dim Sjis_Enc As Encoding = Encoding.GetEncoding("Shift_Jis")

@@ -382,7 +382,9 @@ Partial Public Class frm_21_Rental
         ' KeyPress runs before the key is added, so this narrows text already in the box, such as
         ' pasted full-width input.
         If IsHalf(txt_AllCode.Text) = False Then
+            Dim CaretPos As Integer = StrConv(txt_AllCode.Text.Substring(0, txt_AllCode.SelectionStart), VbStrConv.Narrow).Length
             txt_AllCode.Text = StrConv(txt_AllCode.Text, VbStrConv.Narrow)
+            txt_AllCode.SelectionStart = CaretPos
         End If
 
         ' Any key in the code box clears the message and the shown book details.
@@ -402,7 +404,9 @@ Partial Public Class frm_21_Rental
         End If
 
         If IsHalf(txt_BooksCode.Text) = False Then
+            Dim CaretPos As Integer = StrConv(txt_BooksCode.Text.Substring(0, txt_BooksCode.SelectionStart), VbStrConv.Narrow).Length
             txt_BooksCode.Text = StrConv(txt_BooksCode.Text, VbStrConv.Narrow)
+            txt_BooksCode.SelectionStart = CaretPos
         End If
 
         ' Typing a book code puts back the library message and colour 1.
