@@ -307,10 +307,9 @@ Partial Public Class frm_21_Rental
 
 
             DataTable_WK.Columns.Add(New DataColumn("書名", GetType(String)))
-            ' 登録番号 is Double here but String in the other tables. A non-numeric value throws on
-            ' Rows.Add, and leading zeros are gone when the value is imported back into
-            ' m_tblRental, e.g. "0000000123" becomes "123".
-            DataTable_WK.Columns.Add(New DataColumn("登録番号", GetType(Double)))
+            ' 登録番号 is String here as in the other tables, so leading zeros and non-numeric
+            ' values are kept when the value is imported back into m_tblRental.
+            DataTable_WK.Columns.Add(New DataColumn("登録番号", GetType(String)))
             DataTable_WK.Columns.Add(New DataColumn("貸出年月日", GetType(String)))
             DataTable_WK.Columns.Add(New DataColumn("返却予定日", GetType(String)))
             DataTable_WK.Columns.Add(New DataColumn("貸出中フラグ", GetType(String)))
@@ -351,6 +350,7 @@ Partial Public Class frm_21_Rental
         '   DB接続
 
         If Cn Is Nothing Then
+            Cn = New SqlConnection()
             Cn.ConnectionString = m_Connection
             Cn.Open()
             flg_open = False
