@@ -389,6 +389,10 @@ Partial Public Class frm_21_Rental
 
         Catch ex As Exception
             ErrorMessage = vbCrLf & vbCrLf & Now & ":" & ex.ToString & " :" & "CreateRental_WK1_Kanendo"
+            Dim sw As StreamWriter
+            sw = New StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
+            sw.Write(ErrorMessage)
+            sw.Close()
             If Not READER Is Nothing Then READER.Close()
             If Me.Cn2.State = ConnectionState.Open Then Me.Cn2.Close()
         Finally
