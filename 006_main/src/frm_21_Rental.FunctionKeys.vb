@@ -337,7 +337,7 @@ Partial Public Class frm_21_Rental
         End If
         Mssage.Text = T_LibraryMessage
         Chenge_Color(1)
-        If Mssage.Text = m_LOCAL_MSG(28) Or _
+        If Mssage.Text = m_LOCAL_MSG(29) Or _
             Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) Then
             Mssage.Text = ""
         End If
@@ -578,7 +578,7 @@ Partial Public Class frm_21_Rental
                 txt_BooksCode.Focus()
             End If
         End If
-        If Mssage.Text = m_LOCAL_MSG(28) Or _
+        If Mssage.Text = m_LOCAL_MSG(29) Or _
             Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) Then
             Mssage.Text = ""
         End If

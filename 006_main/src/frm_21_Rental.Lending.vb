@@ -247,7 +247,7 @@ Partial Public Class frm_21_Rental
 							Mssage.Text = ""
 						ElseIf Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) Then 
 							Mssage.Text = ""
-						ElseIf Mssage.Text = m_LOCAL_MSG(28) Then 
+						ElseIf Mssage.Text = m_LOCAL_MSG(29) Then 
 							Mssage.Text = ""
 						ElseIf Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then 
 							Mssage.Text = ""

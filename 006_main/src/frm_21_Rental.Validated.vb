@@ -129,7 +129,7 @@ Partial Public Class frm_21_Rental
                         keyDownF7()
                     Case Is = "F000000008"  'ADD 2009/3/25
                     Case Is = "F000000009"  'ADD 2009/3/25
-                    Case Is = "F0000000010"
+                    Case Is = "F000000010"
                         keyDownF10()
                 End Select
                 Me.txt_GuestCode.Text = ""
@@ -301,7 +301,7 @@ Partial Public Class frm_21_Rental
 
                 ' A message equal to one of these fixed texts is blanked. An empty message lets
                 ' the reservation step below replace it through CreateMessage.
-                If Me.Mssage.Text = m_LOCAL_MSG(28) OrElse Me.Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Me.Mssage.Text = m_LOCAL_MSG(28) OrElse Me.Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
+                If Me.Mssage.Text = m_LOCAL_MSG(29) OrElse Me.Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Me.Mssage.Text = m_LOCAL_MSG(28) OrElse Me.Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then
                     Me.Mssage.Text = ""
                 End If
 
@@ -419,7 +419,7 @@ SKIP_FROM:
         StartTime3 = System.Environment.TickCount       'ADD 2005/01/31
 
         '資料コード
-        Me.txt_BooksCode.Text.Trim()
+        Me.txt_BooksCode.Text = Me.txt_BooksCode.Text.Trim()
         If Me.txt_BooksCode.Text = "" Then
             Me.lbl_BookName.Text = ""
             Me.lbl_Seikyu.Text = ""
