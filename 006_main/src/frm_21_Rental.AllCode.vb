@@ -471,7 +471,7 @@ Partial Public Class frm_21_Rental
                         End If
                         S_baitai = ""
                         ' These notices are blanked so they are not shown at this point.
-                        If Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then               'KOKO YUSEN 2012.04.17
+                        If Mssage.Text = m_LOCAL_MSG(28) OrElse Mssage.Text = m_LOCAL_MSG(29) & m_LOCAL_MSG(27) OrElse Mssage.Text = m_LOCAL_MSG(29) OrElse Mssage.Text = m_LOCAL_MSG(28) & m_LOCAL_MSG(27) Then               'KOKO YUSEN 2012.04.17
                             Mssage.Text = ""
                         End If
                         ' If the rental period check fails, the borrower stays selected while the
