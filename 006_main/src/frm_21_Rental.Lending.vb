@@ -146,11 +146,12 @@ Partial Public Class frm_21_Rental
 										If SerchKasidasiSassuu("", Nothing) = False Then
 											If Group_Code.Visible = False Then
 												'一括貸出を使用しない
-												txt_AllCode.Text = ""
+												txt_GuestCode.Text = ""
+												txt_BooksCode.Text = ""
 												Label1.Text = ""
 												lbl_siryoumei.Text = ""
 												lbl_action.Text = ""
-												txt_AllCode.Focus()
+												txt_GuestCode.Focus()
 												Exit Function
 											Else
 												'一括貸出を使用する
@@ -219,11 +220,12 @@ Partial Public Class frm_21_Rental
 										If SerchKasidasiSassuu("", Nothing) = False Then
 											If Group_Code.Visible = False Then
 												'一括貸出を使用しない
-												txt_AllCode.Text = ""
+												txt_GuestCode.Text = ""
+												txt_BooksCode.Text = ""
 												Label1.Text = ""
 												lbl_siryoumei.Text = ""
 												lbl_action.Text = ""
-												txt_AllCode.Focus()
+												txt_GuestCode.Focus()
 												Exit Function
 											Else
 												'一括貸出を使用する
@@ -311,7 +313,6 @@ Partial Public Class frm_21_Rental
 						'''''''''クラス生徒DB・クラス生徒DB_貸出中追加
 						'UPGRADE_WARNING: オブジェクト oDa は Nothing を返す事があります。詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"' をクリックしてください。
 						ClassRental_Insert(dtSet, oDa, ThreadDelYoyaku)
-						delYoyaku()
 						'''利用者貸し
 					Else
 						'''''''生徒DB_貸出中追加
@@ -583,7 +584,7 @@ Partial Public Class frm_21_Rental
 		strSQL = strSQL & "FROM Ｔ＿貸出 "
 		strSQL = strSQL & "WHERE Ｔ＿貸出.登録番号 ="
 		strSQL = strSQL & "@BooksCode "
-		strSQL = strSQL & "And Ｔ＿貸出.貸出中フラグ = 0 "
+		strSQL = strSQL & "And Ｔ＿貸出.貸出中フラグ = 1 "
 		strSQL = strSQL & "GROUP BY Ｔ＿貸出.生徒番号, Ｔ＿貸出.貸出年月日, Ｔ＿貸出.返却年月日"
 		
 		Try
