@@ -113,7 +113,7 @@ Partial Public Class frm_21_Rental
             End If
             txt_BooksCode.Text = ""
             ' CDbl throws on a non-numeric guest code. By then the row is already inserted, and
-            ' the Catch below ends the method without a message.
+            ' the Catch below logs and reports the error, then ends the method.
             delRiyousya = CDbl(m_strBeforeGuest)
             delId = Id
             StartTime = Environment.TickCount
@@ -122,8 +122,14 @@ Partial Public Class frm_21_Rental
             StartTime = Environment.TickCount
             txt_Rental.Text = Format$(m_clsResql.getRentalDataCount_Today(m_Connection, Nothing), "#,##0")   '14-07-02
             txt_Return.Text = Format$(getReturnDataCount(Nothing), "#,##0")
-        Catch
+        Catch E As Exception
             If Cn.State = ConnectionState.Open Then Cn.Close()
+            Dim aaa1 As String
+            aaa1 = vbCrLf & vbCrLf & Now() & ":" & E.ToString & " :" & "Rental_Insert"
+            Dim sw As New System.IO.StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
+            sw.Write(aaa1)
+            sw.Close()
+            MessageBox.Show(E.Message, "貸出返却エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             SQL.Parameters.Clear()
             If Cn.State = ConnectionState.Open Then Cn.Close()
