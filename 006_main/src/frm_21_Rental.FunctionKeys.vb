@@ -185,6 +185,11 @@ Partial Public Class frm_21_Rental
                             dgHistory.CurrentCell = New DataGridCell(dgHistory.CurrentCell.RowNumber, 0)
                         End If
                     Else
+                        If txt_GuestCode.Text <> "" Then
+                            WK_Code = txt_GuestCode.Text
+                        Else
+                            WK_Code = m_strBeforeGuest
+                        End If
                         CreateRentalHistory(WK_Code)
                         txt_GuestCode.Focus()
                         If m_tblRental.Rows.Count > 0 Then
