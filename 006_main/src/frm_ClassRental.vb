@@ -22,7 +22,7 @@ Public Class frm_ClassRental
 		KeyPreview = True
 		If System.IO.File.Exists(School) = True Then
 			Dim flg_mode As Integer = 1
-			Dim M_R As New Xml.XmlTextReader(School)
+			Using M_R As New Xml.XmlTextReader(School)
 
 			Do While M_R.Read
 				Select Case M_R.LocalName
@@ -39,7 +39,7 @@ Public Class frm_ClassRental
 					Flg_YmdRep = CInt(M_R.ReadString)
 				End If
 			Loop
-			M_R.Close()
+			End Using
 		End If
 
 		Cn.ConnectionString = MC.Str.GetServerConnection()
@@ -82,6 +82,8 @@ Public Class frm_ClassRental
 				cmb_Class.Items.AddRange(New Object() {CStr(dr.Item("学科グループ")) & " - " & CStr(dr.Item("学年グループ")) & " 年 " & CStr(dr.Item("クラスグループ")) & " 組 "})
 			End If
 		End While
+		dr.Close()
+		Cn.Close()
 		cmb_Class.SelectedIndex = 0
 
 	End Sub
@@ -157,6 +159,7 @@ Public Class frm_ClassRental
 			If txt_BarCode.Text.Length = 10 Then
 				'バーコードの場合
 				str_bar = txt_BarCode.Text
+				txt_BarCode.Text = ""
 				' "F000000001" switches the lending screen to lending and "F000000002" to
 				' returning. Other 10-character codes change nothing, but the Enter is still
 				' consumed.
@@ -173,6 +176,7 @@ Public Class frm_ClassRental
 				e.Handled = True
 			Else
 				' For any other length, Enter moves focus to the next control instead.
+				txt_BarCode.Text = ""
 				Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
 				e.Handled = True
 			End If
