@@ -519,6 +519,7 @@ Partial Public Class frm_Etc_Yoyaku
         oCommand.Connection = oConn
         oCommand.CommandText = strSQL
         oConn.Open()
+        Try
         oDataReader = oCommand.ExecuteReader
         ' Only the last row read counts if T＿基本情報 holds several. With no rows, Gakkou keeps its
         ' text and YoyakuK stays at its previous value, which is 0 on first use, so the deadline
@@ -536,9 +537,11 @@ Partial Public Class frm_Etc_Yoyaku
                 YoyakuK = CInt(oDataReader.Item("予約保管期限")) - 1
             End If
         End While
+        Finally
         ' The reader is closed before the connection it uses.
         If Not oDataReader Is Nothing Then oDataReader.Close()
         If Not oConn Is Nothing Then oConn.Close()
+        End Try
     End Sub
 #End Region
 
