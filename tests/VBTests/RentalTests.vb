@@ -383,6 +383,17 @@ Public Class RentalTests
         Assert.Equal("本をかえす", Txt(f, "lbl_Proc"))
         Book(f, "100001")
         Assert.Equal(0, CInt(OnLoan(100001)))
+        '打ちまちがい(1 と Enter)の後でも、読み取った F000000001 が効く
+        OnNext(Function(d) TypeOf d Is frm_ClassRental,
+               Sub(d)
+                   For Each c As Char In "1" & vbCr & "F000000001" & vbCr
+                       d.GetType().GetMethod("frm_ClassRental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                           .Invoke(d, New Object() {d, New KeyPressEventArgs(c)})
+                   Next
+                   If d.Visible Then d.Close()
+               End Sub)
+        Press(f, "btu_Class")
+        Assert.Equal("本をかりる", Txt(f, "lbl_Proc"))
     End Sub
 
 End Class
