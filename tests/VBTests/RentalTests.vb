@@ -145,6 +145,12 @@ Public Class RentalTests
         Assert.Equal("すうじでにゅうりょくしてください。", Txt(f, "Mssage"))
 
         Assert.Equal("", Lend(f, "1001", "12A"))
+        Dim box As TextBox = Ctl(Of TextBox)(f, "txt_BooksCode")                    '全角の番号のあとに打つ
+        box.Text = "１０"
+        box.SelectionStart = 2
+        f.GetType().GetMethod("txt_BooksCode_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(f, New Object() {box, New KeyPressEventArgs("0"c)})
+        Assert.Equal(2, box.SelectionStart)
         Assert.Equal("ばんごうの本はありません。", Lend(f, "1001", "999999"))
         Assert.Equal("該当する資料がありません。", Txt(f, "lbl_BookName"))
         For Each code As String In New String() {"100005", "100006", "100003"}     '除籍・帯出禁止・不明
