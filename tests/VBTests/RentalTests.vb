@@ -65,6 +65,9 @@ Public Class RentalTests
         Assert.Equal("100001", CStr(Grid(f).Rows(0)("登録番号")))
         Assert.Equal("1", Txt(f, "txt_KojinMihenkyaku"))
         Assert.Equal("1", Txt(f, "txt_Rental"))
+        Ctl(Of DataGrid)(f, "dgHistory").CurrentCell = New DataGridCell(0, 0)
+        Click(f, "dgHistory_Click")                                                 '履歴を押しても同じ利用者の履歴
+        Assert.Equal(1, Grid(f).Rows.Count)
         Assert.Equal("やまだ　たろう さんが はらぺこねこの一週間 かりました。",
                      Txt(f, "Label1") & " " & Txt(f, "Label2") & " " & Txt(f, "lbl_siryoumei") & " " & Txt(f, "lbl_action"))
     End Sub
