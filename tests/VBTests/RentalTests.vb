@@ -174,6 +174,8 @@ Public Class RentalTests
         MainDb.Exec("DELETE FROM Ｔ＿予約")
         Lend(f, "1001", "100001")                                                   '自動返却して貸す
         Assert.Equal(1001, CInt(MainDb.Scalar("SELECT 生徒番号 FROM Ｔ＿貸出 WHERE 登録番号 = 100001 AND 貸出中フラグ = 1")))
+        Lend(f, "0000001001", "100001")                                             '借りている本をもう一度読んでも返却しない
+        Assert.Equal(1, CInt(OnLoan(100001)))
         f.Dispose()
 
         MainDb.Exec("UPDATE Ｔ＿基本情報 SET 自動返却貸出 = 0, 集計スタート1 = '2001/04/01', 集計エンド1 = '2002/03/31'")
