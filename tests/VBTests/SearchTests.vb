@@ -58,6 +58,10 @@ Public Class SearchTests
         Assert.Equal({"条件に該当する本は、ありません"}, m_Msgs)
         Assert.Equal("蔵書検索　-　[未登録]", g.CaptionText)
         frm.ActiveControl = g    ' 空の一覧をクリックしても落ちない
+        ' 「・」とかっこのある書名：かっこも検索語のまま探す
+        MainDb.Exec("UPDATE Ｔ＿図書詳細 SET 書名 = '古い・地図(上)' WHERE ID = 3")
+        Answer(DialogResult.OK, m_Msgs)    ' 見つからないときの知らせに答える（待ったままにしない）
+        Assert.Equal({"古い・地図(上)"}, Rows(Search(frm, True, "書名", "古い・地図(上)")))
     End Sub
 
     <Fact>
