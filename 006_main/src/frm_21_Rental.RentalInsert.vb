@@ -13,30 +13,30 @@ Partial Public Class frm_21_Rental
         ' and 30 ms is stored as "9:5:30".
         m_strBeforeTime = Now.Hour & ":" & Now.Minute & ":" & Now.Millisecond
         Yoyaku_Before.Yoyaku_Date = DateValue("1900/01/01")
-        Dim aaa As String
+        Dim strSQL As String
         Dim strTerm As String
         Dim strRange As String
-        aaa = "INSERT INTO Ｔ＿貸出 ( 登録番号, 生徒番号,学科,学年,クラス,貸出中フラグ, 貸出年月日,返却予定日,年,月,日,学期,期間範囲,時間) "
-        aaa = aaa & "VALUES("
-        aaa = aaa & "@BooksCode,"
-        aaa = aaa & "@GuestCode,"
-        aaa = aaa & "@Gakka,"
+        strSQL = "INSERT INTO Ｔ＿貸出 ( 登録番号, 生徒番号,学科,学年,クラス,貸出中フラグ, 貸出年月日,返却予定日,年,月,日,学期,期間範囲,時間) "
+        strSQL = strSQL & "VALUES("
+        strSQL = strSQL & "@BooksCode,"
+        strSQL = strSQL & "@GuestCode,"
+        strSQL = strSQL & "@Gakka,"
         ' This branch and the parameter check below must stay paired: with no grade, a literal 0
         ' is written and no @Gakunen parameter is added.
         If m_strBeforeGakunen = "" Then
-            aaa = aaa & "0,"
+            strSQL = strSQL & "0,"
         Else
-            aaa = aaa & "@Gakunen,"
+            strSQL = strSQL & "@Gakunen,"
         End If
-        aaa = aaa & "@Class,"
-        aaa = aaa & "1, "
-        aaa = aaa & "@RentalDate,"
-        aaa = aaa & "@ReturnDate, "
+        strSQL = strSQL & "@Class,"
+        strSQL = strSQL & "1, "
+        strSQL = strSQL & "@RentalDate,"
+        strSQL = strSQL & "@ReturnDate, "
         ' Year, month and day are written as literal numbers, so a loan on the 5th of March stores
         ' 3 and 5.
-        aaa = aaa & CStr(DatePart("yyyy", Now(), vbSunday, vbFirstJan1)) & ","
-        aaa = aaa & CStr(DatePart("m", Now(), vbSunday, vbFirstJan1)) & ","
-        aaa = aaa & CStr(DatePart("d", Now(), vbSunday, vbFirstJan1)) & ","
+        strSQL = strSQL & CStr(DatePart("yyyy", Now(), vbSunday, vbFirstJan1)) & ","
+        strSQL = strSQL & CStr(DatePart("m", Now(), vbSunday, vbFirstJan1)) & ","
+        strSQL = strSQL & CStr(DatePart("d", Now(), vbSunday, vbFirstJan1)) & ","
         '現在の学期をセットする 09-02-05
         If CStr(m_gBaseInfo.gTotal1.Total1Start) = "1900/01/01" Then
             strTerm = m_gBaseInfo.gTotal1.Total1Title
@@ -63,9 +63,9 @@ Partial Public Class frm_21_Rental
             lbl_siryoumei.Text = ""
             Exit Function
         End If
-        aaa = aaa & "@Term,@Range,@Time)"
+        strSQL = strSQL & "@Term,@Range,@Time)"
         Try
-            SQL.CommandText = aaa
+            SQL.CommandText = strSQL
             SQL.Parameters.Clear()
             SQL.Parameters.AddWithValue("@BooksCode", txt_BooksCode.Text)
             SQL.Parameters.AddWithValue("@GuestCode", txt_GuestCode.Text)
@@ -124,10 +124,10 @@ Partial Public Class frm_21_Rental
             txt_Return.Text = Format$(getReturnDataCount(Nothing), "#,##0")
         Catch E As Exception
             If Cn.State = ConnectionState.Open Then Cn.Close()
-            Dim aaa1 As String
-            aaa1 = vbCrLf & vbCrLf & Now() & ":" & E.ToString & " :" & "Rental_Insert"
+            Dim strErrorLog As String
+            strErrorLog = vbCrLf & vbCrLf & Now() & ":" & E.ToString & " :" & "Rental_Insert"
             Dim sw As New System.IO.StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
-            sw.Write(aaa1)
+            sw.Write(strErrorLog)
             sw.Close()
             MessageBox.Show(E.Message, "貸出返却エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
@@ -145,16 +145,16 @@ Partial Public Class frm_21_Rental
             Return True
         End If
 
-        Dim aaa As String
-        aaa = "Select Ｔ＿貸出.返却年月日,Ｔ＿貸出.貸出年月日 "
-        aaa = aaa & "FROM Ｔ＿貸出 "
-        aaa = aaa & "WHERE Ｔ＿貸出.登録番号 ="
-        aaa = aaa & "@BooksCode "
-        aaa = aaa & "And Ｔ＿貸出.生徒番号 ="
-        aaa = aaa & "@GuestCode "
+        Dim strSQL As String
+        strSQL = "Select Ｔ＿貸出.返却年月日,Ｔ＿貸出.貸出年月日 "
+        strSQL = strSQL & "FROM Ｔ＿貸出 "
+        strSQL = strSQL & "WHERE Ｔ＿貸出.登録番号 ="
+        strSQL = strSQL & "@BooksCode "
+        strSQL = strSQL & "And Ｔ＿貸出.生徒番号 ="
+        strSQL = strSQL & "@GuestCode "
         Dim wkDataReader As SqlDataReader
         Try
-            SQL.CommandText = aaa
+            SQL.CommandText = strSQL
             SQL.Parameters.Clear()
             SQL.Parameters.AddWithValue("@BooksCode", txt_BooksCode.Text)
             SQL.Parameters.AddWithValue("@GuestCode", txt_GuestCode.Text)
@@ -190,12 +190,12 @@ Partial Public Class frm_21_Rental
                 End If
             Loop
         Catch E As Exception
-            Dim aaa1 As String      '11-02-16
-            aaa1 = vbCrLf & vbCrLf & Now() & ":" & E.ToString & " :" & "SerachDoitu"
+            Dim strErrorLog As String      '11-02-16
+            strErrorLog = vbCrLf & vbCrLf & Now() & ":" & E.ToString & " :" & "SerachDoitu"
             ' Errors are appended to SPJr_ERR.txt in the startup folder, using the system default
             ' encoding.
             Dim sw As New System.IO.StreamWriter(Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
-            sw.Write(aaa1)
+            sw.Write(strErrorLog)
             sw.Close()
             If wkDataReader IsNot Nothing Then wkDataReader.Close()
             If Cn.State = ConnectionState.Open Then
