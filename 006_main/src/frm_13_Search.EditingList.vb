@@ -148,7 +148,7 @@ Partial Public Class frm_13_Search
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 254 Then
-                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 254)
+                txt_start1.Text = MC.Str.CutByBytes(objEncode, txt_start1.Text, 254)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
             'ヨミ
@@ -219,7 +219,7 @@ Partial Public Class frm_13_Search
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 499 Then
-                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 499)
+                txt_start1.Text = MC.Str.CutByBytes(objEncode, txt_start1.Text, 499)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
             '備考
@@ -227,7 +227,7 @@ Partial Public Class frm_13_Search
             txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana '日本語入力
             objEncode = System.Text.Encoding.GetEncoding("Shift_Jis")
             If objEncode.GetByteCount(txt_start1.Text) > 49 Then
-                txt_start1.Text = CutByBytes(objEncode, txt_start1.Text, 49)
+                txt_start1.Text = MC.Str.CutByBytes(objEncode, txt_start1.Text, 49)
                 txt_start1.SelectionStart = Len(txt_start1.Text)
             End If
 

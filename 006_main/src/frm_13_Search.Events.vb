@@ -185,7 +185,7 @@ Partial Public Class frm_13_Search
             Case "内容", "件名"
                 Dim objSJISEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If objSJISEncoding.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutByBytes(objSJISEncoding, txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(objSJISEncoding, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"

@@ -68,7 +68,7 @@ Partial Public Class frm_13_Search
                 ' With 255 bytes kept, the box holds up to 255 half-width or 127 full-width
                 ' characters.
                 If Enc.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = CutByBytes(Enc, txt_start1.Text, 255)
+                    txt_start1.Text = MC.Str.CutByBytes(Enc, txt_start1.Text, 255)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -159,7 +159,7 @@ Partial Public Class frm_13_Search
                 If Enc.GetByteCount(txt_start1.Text) > 499 Then
                     ' This item keeps up to 499 bytes, one fewer than the 255-byte items' pattern of
                     ' count-plus-one would give.
-                    txt_start1.Text = CutByBytes(Enc, txt_start1.Text, 499)
+                    txt_start1.Text = MC.Str.CutByBytes(Enc, txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
@@ -244,7 +244,7 @@ Partial Public Class frm_13_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 254)
+                    txt_start2.Text = MC.Str.CutByBytes(Enc, txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -304,14 +304,14 @@ Partial Public Class frm_13_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 499)
+                    txt_start2.Text = MC.Str.CutByBytes(Enc, txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
                 txt_start2.ImeMode = ImeMode.Hiragana
                 Dim Enc As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If Enc.GetByteCount(txt_start2.Text) > 49 Then
-                    txt_start2.Text = CutByBytes(Enc, txt_start2.Text, 49)
+                    txt_start2.Text = MC.Str.CutByBytes(Enc, txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"

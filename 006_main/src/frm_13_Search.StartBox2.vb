@@ -66,7 +66,7 @@ Partial Public Class frm_13_Search
                 ' 254 bytes is 127 full-width characters. Longer text is cut to whole characters
                 ' within 255 bytes.
                 If buf > 254 Then
-                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 255)
+                    txt_start2.Text = MC.Str.CutByBytes(enc, txt_start2.Text, 255)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -174,7 +174,7 @@ Partial Public Class frm_13_Search
                 buf = enc.GetByteCount(txt_start2.Text)
                 ' The limit is 499 bytes, in both the test and the cut.
                 If buf > (500 - 1) Then
-                    txt_start2.Text = CutByBytes(enc, txt_start2.Text, 500 - 1)
+                    txt_start2.Text = MC.Str.CutByBytes(enc, txt_start2.Text, 500 - 1)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
@@ -283,7 +283,7 @@ Partial Public Class frm_13_Search
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > 254 Then
                     ' 254 bytes is 127 full-width characters.
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(enc, txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -367,7 +367,7 @@ Partial Public Class frm_13_Search
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > (500 - 1) Then
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 500 - 1)
+                    txt_start3.Text = MC.Str.CutByBytes(enc, txt_start3.Text, 500 - 1)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"
@@ -376,7 +376,7 @@ Partial Public Class frm_13_Search
                 enc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 buf = enc.GetByteCount(txt_start3.Text)
                 If buf > 49 Then
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 49)
+                    txt_start3.Text = MC.Str.CutByBytes(enc, txt_start3.Text, 49)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "除籍番号"
@@ -417,12 +417,4 @@ Partial Public Class frm_13_Search
                 End If
         End Select
     End Sub
-
-    Private Function CutByBytes(ByVal enc As System.Text.Encoding, ByVal s As String, ByVal maxBytes As Integer) As String
-        Dim n As Integer = s.Length
-        Do While n > 0 AndAlso enc.GetByteCount(s.Substring(0, n)) > maxBytes
-            n -= 1
-        Loop
-        Return s.Substring(0, n)
-    End Function
 End Class

@@ -251,7 +251,7 @@ Partial Public Class frm_14_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 254) 'テキスト中の一部を抽出する
+                    txt_start1.Text = MC.Str.CutByBytes(sjisEnc, txt_start1.Text, 254) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ" 'カタカナ255
@@ -310,14 +310,14 @@ Partial Public Class frm_14_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 499) 'テキスト中の一部を抽出する
+                    txt_start1.Text = MC.Str.CutByBytes(sjisEnc, txt_start1.Text, 499) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 49 Then
-                    txt_start1.Text = CutByBytes(sjisEnc, txt_start1.Text, 49) 'テキスト中の一部を抽出する
+                    txt_start1.Text = MC.Str.CutByBytes(sjisEnc, txt_start1.Text, 49) 'テキスト中の一部を抽出する
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "除籍番号"

@@ -73,7 +73,7 @@ Handles txt_start3.Validated
                 enc = Encoding.GetEncoding("Shift_Jis")
                 ' 255 bytes hold 255 half-width characters, or 127 full-width ones.
                 If enc.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 255)
+                    txt_start3.Text = MC.Str.CutByBytes(enc, txt_start3.Text, 255)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -178,7 +178,7 @@ Handles txt_start3.Validated
                 ' These fields keep up to 499 bytes, one fewer than the 500-byte cut used for the
                 ' neighbouring limits.
                 If enc.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutByBytes(enc, txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(enc, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "備考", "付記"

@@ -163,7 +163,7 @@ Partial Public Class frm_14_Search
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 ' The cut keeps up to 499 bytes, which holds up to 249 full-width characters.
                 If sjis.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = CutByBytes(sjis, txt_start1.Text, 499)
+                    txt_start1.Text = MC.Str.CutByBytes(sjis, txt_start1.Text, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"
@@ -248,7 +248,7 @@ Partial Public Class frm_14_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 254)
+                    txt_start2.Text = MC.Str.CutByBytes(sjis, txt_start2.Text, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -308,14 +308,14 @@ Partial Public Class frm_14_Search
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 499)
+                    txt_start2.Text = MC.Str.CutByBytes(sjis, txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "備考", "付記"
                 txt_start2.ImeMode = ImeMode.Hiragana
                 sjis = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 49 Then
-                    txt_start2.Text = CutByBytes(sjis, txt_start2.Text, 49)
+                    txt_start2.Text = MC.Str.CutByBytes(sjis, txt_start2.Text, 49)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
             Case "除籍番号"

@@ -63,7 +63,7 @@ Partial Public Class frm_14_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim enc_S As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc_S.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = CutByBytes(enc_S, txt_start2.Text, 255)
+                    txt_start2.Text = MC.Str.CutByBytes(enc_S, txt_start2.Text, 255)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -161,7 +161,7 @@ Partial Public Class frm_14_Search
             Case "内容", "件名"
                 Dim enc_S As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc_S.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = CutByBytes(enc_S, txt_start2.Text, 499)
+                    txt_start2.Text = MC.Str.CutByBytes(enc_S, txt_start2.Text, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -261,7 +261,7 @@ Partial Public Class frm_14_Search
                 txt_start3.ImeMode = ImeMode.Hiragana
                 Dim enc_S As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc_S.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = CutByBytes(enc_S, txt_start3.Text, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(enc_S, txt_start3.Text, 254)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -333,7 +333,7 @@ Partial Public Class frm_14_Search
                 txt_start3.ImeMode = ImeMode.Hiragana
                 Dim enc_S As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc_S.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutByBytes(enc_S, txt_start3.Text, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(enc_S, txt_start3.Text, 499)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -341,7 +341,7 @@ Partial Public Class frm_14_Search
                 txt_start3.ImeMode = ImeMode.Hiragana
                 Dim enc_S As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc_S.GetByteCount(txt_start3.Text) > 49 Then
-                    txt_start3.Text = CutByBytes(enc_S, txt_start3.Text, 49)
+                    txt_start3.Text = MC.Str.CutByBytes(enc_S, txt_start3.Text, 49)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
 
@@ -378,14 +378,5 @@ Partial Public Class frm_14_Search
     End Sub
 
 #End Region
-
-    ' Returns the longest leading part of the text whose byte count fits within maxBytes.
-    Private Function CutByBytes(ByVal enc As Encoding, ByVal text As String, ByVal maxBytes As Integer) As String
-        Dim n As Integer = text.Length
-        Do While n > 0 AndAlso enc.GetByteCount(text.Substring(0, n)) > maxBytes
-            n -= 1
-        Loop
-        Return text.Substring(0, n)
-    End Function
 
 End Class

@@ -139,5 +139,17 @@ Module Str
         Return "'" & Replace(strValue, "'", "''") & "'"
     End Function
 
+    ''' <summary>
+    ''' バイト数で切り詰めた文字列(全角文字を途中で切らない)
+    ''' </summary>
+    ''' <returns>バイト数が maxBytes に収まる、いちばん長い先頭部分</returns>
+    Public Function CutByBytes(ByVal enc As System.Text.Encoding, ByVal text As String, ByVal maxBytes As Integer) As String
+        Dim n As Integer = text.Length
+        Do While n > 0 AndAlso enc.GetByteCount(text.Substring(0, n)) > maxBytes
+            n -= 1
+        Loop
+        Return text.Substring(0, n)
+    End Function
+
 End Module
 End Namespace
