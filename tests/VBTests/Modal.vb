@@ -10,7 +10,12 @@ Public Module Modal
 
     ''' <summary>フォームの Private イベントハンドラーを (Nothing, EventArgs.Empty) で呼ぶ</summary>
     Public Sub Click(ByVal frm As Form, ByVal handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+        Raise(frm, handler, Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>フォームの Private イベントハンドラーを (sender, e) で呼ぶ</summary>
+    Public Sub Raise(ByVal frm As Form, ByVal handler As String, ByVal sender As Object, ByVal e As EventArgs)
+        frm.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {sender, e})
     End Sub
 
     ''' <summary>デザイナーの Friend コントロールを名前で取り出す</summary>

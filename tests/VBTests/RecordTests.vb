@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports AdvanceSoftware.VBReport7
 Imports main
 
@@ -17,7 +16,7 @@ Public Class RecordTests
     ''' <summary>番号の欄に text を入れて Enter を押す（KeyPress ハンドラーを呼ぶ）</summary>
     Private Sub Enter(ByVal frm As Form, ByVal box As String, ByVal handler As String, ByVal text As String)
         Ctl(Of TextBox)(frm, box).Text = text
-        frm.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, New KeyPressEventArgs(ChrW(13))})
+        Raise(frm, handler, Nothing, New KeyPressEventArgs(ChrW(13)))
     End Sub
 
     Private Function Rows(ByVal frm As Form, ByVal name As String) As DataRow()

@@ -25,8 +25,7 @@ Public Class RentalTests
         Dim t As TextBox = Ctl(Of TextBox)(f, box)
         t.Focus()
         t.Text = code
-        f.GetType().GetMethod("frm_21_Rental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(f, New Object() {f, New KeyPressEventArgs(Chr(13))})
+        Raise(f, "frm_21_Rental_KeyPress", f, New KeyPressEventArgs(Chr(13)))
         Application.DoEvents()
     End Sub
 
@@ -151,8 +150,7 @@ Public Class RentalTests
         Dim box As TextBox = Ctl(Of TextBox)(f, "txt_BooksCode")                    '全角の番号のあとに打つ
         box.Text = "１０"
         box.SelectionStart = 2
-        f.GetType().GetMethod("txt_BooksCode_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(f, New Object() {box, New KeyPressEventArgs("0"c)})
+        Raise(f, "txt_BooksCode_KeyPress", box, New KeyPressEventArgs("0"c))
         Assert.Equal(2, box.SelectionStart)
         Assert.Equal("ばんごうの本はありません。", Lend(f, "1001", "999999"))
         Assert.Equal("該当する資料がありません。", Txt(f, "lbl_BookName"))
@@ -386,8 +384,7 @@ Public Class RentalTests
         OnNext(Function(d) TypeOf d Is frm_ClassRental,
                Sub(d)
                    For Each c As Char In "F000000002" & vbCr
-                       d.GetType().GetMethod("frm_ClassRental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                           .Invoke(d, New Object() {d, New KeyPressEventArgs(c)})
+                       Raise(d, "frm_ClassRental_KeyPress", d, New KeyPressEventArgs(c))
                    Next
                End Sub)
         Press(f, "btu_Class")
@@ -398,8 +395,7 @@ Public Class RentalTests
         OnNext(Function(d) TypeOf d Is frm_ClassRental,
                Sub(d)
                    For Each c As Char In "1" & vbCr & "F000000001" & vbCr
-                       d.GetType().GetMethod("frm_ClassRental_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                           .Invoke(d, New Object() {d, New KeyPressEventArgs(c)})
+                       Raise(d, "frm_ClassRental_KeyPress", d, New KeyPressEventArgs(c))
                    Next
                    If d.Visible Then d.Close()
                End Sub)

@@ -141,7 +141,7 @@ Public Class SearchTests
                     ' 名前を入れて Enter → 利用者一覧（学科・出席番号が NULL の利用者も出る）
                     For Each n As String In {"山田", "中村"}
                         Ctl(Of TextBox)(y, "txt_Name").Text = n
-                        y.GetType().GetMethod("txt_Name_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(y, New Object() {y, New KeyEventArgs(Keys.Enter)})
+                        Raise(y, "txt_Name_KeyDown", y, New KeyEventArgs(Keys.Enter))
                         For Each it As ListViewItem In Ctl(Of ListView)(y, "LV_User").Items
                             found.Add(it.SubItems(5).Text & ":" & it.SubItems(6).Text)
                         Next
@@ -197,7 +197,7 @@ Public Class SearchTests
         ' Enter で次の項目（氏名は TabStop なし → 予約帳）へ
         y.ActiveControl = Ctl(Of TextBox)(y, "txt_Code")
         Dim e As New KeyPressEventArgs(ChrW(13))
-        y.GetType().GetMethod("frm_Etc_Yoyaku_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(y, New Object() {y, e})
+        Raise(y, "frm_Etc_Yoyaku_KeyPress", y, e)
         Assert.True(e.Handled)
         Dim grid As DataGrid = Ctl(Of DataGrid)(y, "Grid_Yoyaku")
         Assert.True(grid Is y.ActiveControl OrElse grid.Contains(y.ActiveControl))
