@@ -80,11 +80,7 @@ Partial Public Class frm_13_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim objSJISEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If objSJISEncoding.GetByteCount(txt_start3.Text) > 254 Then
-                    Dim strCut As String = txt_start3.Text
-                    Do While objSJISEncoding.GetByteCount(strCut) > 255
-                        strCut = strCut.Substring(0, strCut.Length - 1)
-                    Loop
-                    txt_start3.Text = strCut
+                    txt_start3.Text = MC.Str.CutByBytes(objSJISEncoding, txt_start3.Text, 255)
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"

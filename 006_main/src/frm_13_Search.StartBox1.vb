@@ -225,7 +225,7 @@ Partial Public Class frm_13_Search
                 If Enc.GetByteCount(txt_start2.Text) > 9 Then
                     ' Discarding any key other than Backspace stops the box from growing once it
                     ' already holds more than 9 bytes.
-                    e.Handled = (e.KeyChar <> vbBack)
+                    If e.KeyChar <> vbBack Then e.Handled = True
                     txt_start2.Text = New String(Enc.GetChars(Enc.GetBytes(txt_start2.Text), 0, 10))
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If

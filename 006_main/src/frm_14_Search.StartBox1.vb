@@ -72,11 +72,7 @@ Partial Public Class frm_14_Search
                 ' In Shift_JIS, full-width characters take two bytes and half-width ones take one.
                 ' A 255-byte cut is therefore about 127 kanji, or 255 half-width characters.
                 If sjis.GetByteCount(txt_start1.Text) > 254 Then
-                    Dim cut As String = txt_start1.Text
-                    Do While sjis.GetByteCount(cut) > 255
-                        cut = cut.Substring(0, cut.Length - 1)
-                    Loop
-                    txt_start1.Text = cut
+                    txt_start1.Text = MC.Str.CutByBytes(sjis, txt_start1.Text, 255)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
