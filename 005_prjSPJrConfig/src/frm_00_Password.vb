@@ -181,6 +181,15 @@ Public Class frm_00_Password
                     Case 18
                         SpJrConfig.Flg_RentRireki = xElem.ChildNodes(0).Value
 
+                    Case 19
+                        SpJrConfig.Flg_CuteLibrary = xElem.ChildNodes(0).Value
+
+                    Case 20
+                        SpJrConfig.Cl_StartPos = xElem.ChildNodes(0).Value
+
+                    Case 21
+                        SpJrConfig.Cl_WordCnt = xElem.ChildNodes(0).Value
+
                 End Select
 
                 xElem = xElem.NextSibling

@@ -1103,6 +1103,10 @@ Public Class frm_01_Main
         xml += "    <Flg_Yayakumei>" & Flg_Yayakumei & "</Flg_Yayakumei>"
         '★【２０２０/３/1】 【№１２６７】　個人実績表示を許可する場合に貸出履歴が表示されない
         xml += "    <RentRireki>" & Flg_RentRireki & "</RentRireki>"
+        '★【２０１８/８/２７】 【№５２５】 Jr用Configにキューテイの項目を追加
+        xml += "    <Flg_CuteLibrary>" & Flg_CuteLibrary & "</Flg_CuteLibrary>"
+        xml += "    <Cl_StartPos>" & Cl_StartPos & "</Cl_StartPos>"
+        xml += "    <Cl_WordCnt>" & Cl_WordCnt & "</Cl_WordCnt>"
         xml += "</LOADCONFIG_DATA>" & vbCrLf
         Dim m_xml As New XmlDocument
         ' LoadXml sits outside the Try, so malformed markup throws to the caller instead of

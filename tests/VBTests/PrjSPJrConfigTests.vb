@@ -62,6 +62,9 @@ Public Class PrjSPJrConfigTests
     <Fact>
     Public Sub SaveWritesCheckedBoxesModeColourAndFolderInShiftJis()
         SetConfig("RentRireki", "1")
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding(932)
+        File.WriteAllText(ConfigFile, File.ReadAllText(ConfigFile, sjis).Replace("</LOADCONFIG_DATA>",
+                          "<Flg_CuteLibrary>1</Flg_CuteLibrary><Cl_StartPos>3</Cl_StartPos><Cl_WordCnt>10</Cl_WordCnt></LOADCONFIG_DATA>"), sjis)
         Dim main As frm_01_Main = Login("")
         Ctl(Of RadioButton)(main, "RB_School2").Checked = True
         Ctl(Of CheckBox)(main, "Chk_PrintOK").Checked = False
@@ -76,7 +79,8 @@ Public Class PrjSPJrConfigTests
         Assert.True(main.Visible)
         Dim config As XmlElement = Saved()
         Assert.Equal("Mode RentReturn Rireki Flg_Print Flg_Yoyaku Flg_Jisseki Flg_BookName Flg_Jisseki2 Flg_SeitoName Flg_YmdRep " &
-                     "Flg_Cancel Flg_StudentID PenColor Img_OK_On ConfigPass UseMstDir Flg_Wor Flg_Yayakumei RentRireki",
+                     "Flg_Cancel Flg_StudentID PenColor Img_OK_On ConfigPass UseMstDir Flg_Wor Flg_Yayakumei RentRireki " &
+                     "Flg_CuteLibrary Cl_StartPos Cl_WordCnt",
                      String.Join(" ", config.ChildNodes.Cast(Of XmlElement)().Select(Function(e) e.Name)))
         Assert.Equal("1", config("Mode").InnerText)
         Assert.Equal("0", config("Flg_Print").InnerText)
@@ -90,6 +94,8 @@ Public Class PrjSPJrConfigTests
         ' 空のパスワードは全角スペース（Shift_JIS で 81 40）で書かれる
         Assert.Equal("　", config("ConfigPass").InnerText)
         Assert.Contains("81-40", BitConverter.ToString(File.ReadAllBytes(ConfigFile)))
+        ' 読んだキューテイの設定（タブは画面に出ない）も書き戻される
+        Assert.Equal({"1", "3", "10"}, {config("Flg_CuteLibrary").InnerText, config("Cl_StartPos").InnerText, config("Cl_WordCnt").InnerText})
     End Sub
 
     ''' <summary>
