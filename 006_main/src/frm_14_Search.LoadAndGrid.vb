@@ -82,9 +82,14 @@ Partial Public Class frm_14_Search
 
         Dim Array As Object
         ' Keeps only the third backslash-separated part of UseMstDir. "C:\App\Data\" gives "Data".
-        ' With fewer than two backslashes, or with no settings file, Array(2) throws.
+        ' With fewer than two backslashes, or with no settings file, the Database folder is used,
+        ' as in Form1.
         Array = Split(Strubg, "\")
-        Strubg = Array(2)
+        If UBound(Array) >= 2 Then
+            Strubg = Array(2)
+        Else
+            Strubg = "Database"
+        End If
 
         Cn.ConnectionString = main.MC.Str.GetServerConnection
         Connection = Cn.ConnectionString
@@ -152,10 +157,11 @@ Partial Public Class frm_14_Search
             Grid_Search.CaptionText = "蔵書数　-　[ " & Format(Grid_Search.CurrentCell.RowNumber + 1, "#,###") & " / " & Format(tblSearch.Rows.Count, "#,###") & " ] " & CStr(tblSearch.Rows(lastRow).Item(0))
 
             Select Case Grid_Search.CurrentCell.ColumnNumber
-                ' The case values follow tblSearch's column count, not the grid's. After Set_SQL
-                ' the table has the 7 selected columns, so Count - 4 is 3 and Count - 3 is 4. With
-                ' the reserve column shown, those are the grid's reserve and detail icon columns.
-                ' Adding or removing a selected column shifts both cases.
+                ' The case values follow tblSearch's column count, not the grid's. With the reserve
+                ' column shown the table has 7 selected columns, so Count - 4 is 3 and Count - 3 is
+                ' 4, the grid's reserve and detail icon columns. Without it the table has 6 and
+                ' Count - 3 is 3, the detail icon column. Adding or removing a selected column
+                ' shifts both cases.
                 Case tblSearch.Columns.Count - 4
 
                     ' Zoom_1, Zoom_2 and Zoom_3 refuse a reservation. Zoom_4 goes through one more
@@ -487,7 +493,11 @@ Partial Public Class frm_14_Search
         ' a book gets. The click handler reads only the file name (Zoom_1 to Zoom_4) from this
         ' path.
         strSQL = strSQL & "(IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数=0 AND Ｑ＿貸出可能冊数.帯出禁止カウント>0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.蔵書数>1 AND Ｑ＿貸出可能冊数.貸出冊数>0,'" & SqlImagePath & "Zoom_4.bmp',IIF(Ｔ＿図書.除籍フラグ=1 AND Ｔ＿図書.不明図書フラグ=0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｔ＿図書.除籍フラグ=0 AND Ｔ＿図書.不明図書フラグ=1,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.帯出禁止カウント>0 ,'" & SqlImagePath & "Zoom.bmp','" & SqlImagePath & "Zoom_4.bmp')))))))) AS 詳細, " & vbCrLf
-        strSQL = strSQL & "('" & SqlImagePath & "Zoom.jpg') AS 予約, " & vbCrLf
+        ' As in CreateGrid_editingList, the 予約 column is selected only when the grid shows it, so
+        ' the click handler finds the detail icon and the ID at the same places.
+        If Flg_Yoyaku = 1 Then
+            strSQL = strSQL & "('" & SqlImagePath & "Zoom.jpg') AS 予約, " & vbCrLf
+        End If
         strSQL &= "Ｔ＿図書詳細.ID, " & vbCrLf
         strSQL &= "Ｑ＿貸出可能冊数.帯出禁止カウント "
         strSQL &= "FROM (Ｔ＿図書 " & vbCrLf
@@ -498,7 +508,9 @@ Partial Public Class frm_14_Search
         strSQL &= "Ｔ＿図書詳細.著者名, " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.出版社, " & vbCrLf
         strSQL = strSQL & "(IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数=0 AND Ｑ＿貸出可能冊数.帯出禁止カウント>0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.蔵書数>1 AND Ｑ＿貸出可能冊数.貸出冊数>0,'" & SqlImagePath & "Zoom_4.bmp',IIF(Ｔ＿図書.除籍フラグ=1 AND Ｔ＿図書.不明図書フラグ=0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｔ＿図書.除籍フラグ=0 AND Ｔ＿図書.不明図書フラグ=1,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.帯出禁止カウント>0 ,'" & SqlImagePath & "Zoom.bmp','" & SqlImagePath & "Zoom_4.bmp')))))))), " & vbCrLf
-        strSQL = strSQL & "('" & SqlImagePath & "Zoom.jpg'), " & vbCrLf
+        If Flg_Yoyaku = 1 Then
+            strSQL = strSQL & "('" & SqlImagePath & "Zoom.jpg'), " & vbCrLf
+        End If
         strSQL &= "Ｔ＿図書詳細.ID, " & vbCrLf
         strSQL &= "Ｑ＿貸出可能冊数.帯出禁止カウント, "
         ' The kana columns are grouped but not selected, so the sort file can name them in ORDER
@@ -547,8 +559,8 @@ Partial Public Class frm_14_Search
         oDa.Fill(dtSet, "検索")
 
         ' From here tblSearch is the adapter's table, so row items follow the SELECT order: 0
-        ' title, 3 the 詳細 icon path, 4 the 予約 path, 5 ID, 6 帯出禁止カウント. The column list in
-        ' CreateTable no longer applies.
+        ' title, 3 the 詳細 icon path, 4 the 予約 path (only when Flg_Yoyaku = 1), then ID and
+        ' 帯出禁止カウント. The column list in CreateTable no longer applies.
         tblSearch = dtSet.Tables("検索")
 
         Grid_Search.SetDataBinding(dtSet, "検索")

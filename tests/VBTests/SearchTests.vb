@@ -41,6 +41,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub SearchJoinsConditionsWithAndOrAndReportsNoHit()
+        SetConfig("UseMstDir", "　")    ' 005 が空の保存先を書いた設定（全角空白）でも開く
         Dim frm As New frm_14_Search
         ' 著者名 OR ISBN(10 桁・ハイフンあり → ISBN-13)
         Assert.Equal({"はらぺこねこの一週間", "星のふしぎ図鑑"}, Rows(Search(frm, False, "著者名", "宇宙", "ISBN", "4-12-345678-X")))
@@ -79,6 +80,22 @@ Public Class SearchTests
         Assert.Equal("星のふしぎ図鑑", title)
         Assert.Equal(3, copies)
         Assert.Equal("蔵書数　-　[ 1 / 1 ] 星のふしぎ図鑑", g.CaptionText)
+        ' 予約を使わない設定：予約の列がなく 4 列目が詳細（並べなおした一覧でも）
+        SetConfig("Flg_Yoyaku", "0")
+        title = Nothing
+        Dim frm As New frm_14_Search
+        frm.Show()
+        frm.txt_Narabi = "0"
+        g = Ctl(Of DataGrid)(frm, "Grid_Search")
+        Dim row As Integer = Array.IndexOf(CType(g.DataSource, DataSet).Tables("検索").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray(), "星のふしぎ図鑑")
+        OnNext(Function(f) TypeOf f Is frm_Etc_BookID_Detail,
+               Sub(f)
+                   title = Ctl(Of Label)(f, "lbl_Syomei").Text
+                   f.Close()
+                   m_Dialogs.Add(f)
+               End Sub)
+        g.CurrentCell = New DataGridCell(row, 3)
+        Assert.Equal("星のふしぎ図鑑", title)
     End Sub
 
     ''' <summary>予約欄から予約画面を開き、act を行って閉じる</summary>
