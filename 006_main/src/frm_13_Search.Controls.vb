@@ -95,16 +95,14 @@ Partial Public Class frm_13_Search
         strSQL &= "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿図書.ID = Ｔ＿図書詳細.ID) " & vbCrLf
         strSQL &= "INNER JOIN Ｑ＿貸出可能冊数 ON Ｔ＿図書.ID = Ｑ＿貸出可能冊数.ID " & vbCrLf
         strSQL &= "WHERE Ｔ＿図書.除籍フラグ= 0 " & vbCrLf
-        ' Every selected expression is repeated in GROUP BY; the kana columns are grouped too, so
-        ' the sort file can name them in ORDER BY.
+        ' Every selected expression but the constant 予約 path (SQL Server refuses a constant in
+        ' GROUP BY) is repeated in GROUP BY; the kana columns are grouped too, so the sort file can
+        ' name them in ORDER BY.
         strSQL &= "GROUP BY "
         strSQL &= "Ｔ＿図書詳細.書名, " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.著者名, " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.出版社, " & vbCrLf
         strSQL &= SqlDetail & ", " & vbCrLf
-        If Flg_Yoyaku = 1 Then
-            strSQL &= "('" & SqlImagePath & "Zoom.jpg'), " & vbCrLf
-        End If
         strSQL &= "Ｔ＿図書詳細.ID, " & vbCrLf
         strSQL &= "Ｑ＿貸出可能冊数.帯出禁止カウント, "
         strSQL &= "Ｔ＿図書詳細.書名かな, " & vbCrLf

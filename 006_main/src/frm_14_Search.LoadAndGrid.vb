@@ -508,13 +508,11 @@ Partial Public Class frm_14_Search
         strSQL &= "Ｔ＿図書詳細.著者名, " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.出版社, " & vbCrLf
         strSQL = strSQL & "(IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数=0 AND Ｑ＿貸出可能冊数.帯出禁止カウント>0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.蔵書数>1 AND Ｑ＿貸出可能冊数.貸出冊数>0,'" & SqlImagePath & "Zoom_4.bmp',IIF(Ｔ＿図書.除籍フラグ=1 AND Ｔ＿図書.不明図書フラグ=0,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｔ＿図書.除籍フラグ=0 AND Ｔ＿図書.不明図書フラグ=1,'" & SqlImagePath & "Zoom_2.bmp',IIF(Ｑ＿貸出可能冊数.貸出可能冊数>0,'" & SqlImagePath & "Zoom.bmp',IIF(Ｑ＿貸出可能冊数.帯出禁止カウント>0 ,'" & SqlImagePath & "Zoom.bmp','" & SqlImagePath & "Zoom_4.bmp')))))))), " & vbCrLf
-        If Flg_Yoyaku = 1 Then
-            strSQL = strSQL & "('" & SqlImagePath & "Zoom.jpg'), " & vbCrLf
-        End If
         strSQL &= "Ｔ＿図書詳細.ID, " & vbCrLf
         strSQL &= "Ｑ＿貸出可能冊数.帯出禁止カウント, "
         ' The kana columns are grouped but not selected, so the sort file can name them in ORDER
-        ' BY. Every selected expression must also be repeated here exactly.
+        ' BY. Every selected expression but the constant 予約 path (SQL Server refuses a constant in
+        ' GROUP BY) must also be repeated here exactly.
         strSQL &= "Ｔ＿図書詳細.書名かな, " & vbCrLf
         strSQL &= "Ｔ＿図書詳細.著者名かな " & vbCrLf
 
