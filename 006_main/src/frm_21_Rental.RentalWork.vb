@@ -363,6 +363,7 @@ Partial Public Class frm_21_Rental
                 End If
             Else
                 If Me.Cn2.State = ConnectionState.Closed Then
+                    Me.Cn2.ConnectionString = m_Connection_Kanendo
                     SQL2.Connection = Me.Cn2
                     Me.Cn2.Open()
                 Else

@@ -231,6 +231,8 @@ Public Class RentalTests
         f = Open()
         Guest(f, "1001")
         Assert.Equal("さくねんにかりたままの本があります。かしだせません。", Txt(f, "Mssage"))
+        Assert.Equal("100003", CStr(Grid(f).Rows(0)("登録番号")))                   '前年度の貸出も履歴に出て、延滞に数える
+        Assert.Equal("2", Txt(f, "txt_KojinEntai"))
     End Sub
 
     Private Sub Press(ByVal f As Form, ByVal button As String)
