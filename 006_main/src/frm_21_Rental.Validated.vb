@@ -153,9 +153,8 @@ Partial Public Class frm_21_Rental
         End If
 
 
-        ' The same two trimming steps run again after the lookup below. With CD_FLG2 set and no
-        ' lookup result, a scanned code loses one character here and one more there. For example,
-        ' "1234567890" reaches GetStudentInfo as "12345678".
+        ' The last character is cut only here, before the lookup below, so with CD_FLG2 set a
+        ' scanned "1234567890" reaches GetStudentInfo as "123456789".
         If Me.CD_FLG = True Then
             Me.txt_GuestCode.Text = Mid(Me.txt_GuestCode.Text, 1, 10)
         End If
@@ -207,13 +206,6 @@ Partial Public Class frm_21_Rental
 
         If Me.CD_FLG = True Then
             Me.txt_GuestCode.Text = Mid(Me.txt_GuestCode.Text, 1, 10)
-        End If
-        ',Me.CD_FLG2 フラグはTrueであれば無条件で入力末尾の文字を消す
-        If Len(Me.txt_GuestCode.Text) > 0 Then
-            If CD_FLG2 = True Then
-                Me.Cute_Len = Len(Me.txt_GuestCode.Text)
-                Me.txt_GuestCode.Text = Mid(Me.txt_GuestCode.Text, 1, Me.Cute_Len - 1)
-            End If
         End If
         Try
 

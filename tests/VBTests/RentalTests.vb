@@ -69,6 +69,12 @@ Public Class RentalTests
         Assert.Equal(1, Grid(f).Rows.Count)
         Assert.Equal("やまだ　たろう さんが はらぺこねこの一週間 かりました。",
                      Txt(f, "Label1") & " " & Txt(f, "Label2") & " " & Txt(f, "lbl_siryoumei") & " " & Txt(f, "lbl_action"))
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET Cute_CD = 1")                            '番号の末尾の 1 文字（チェック文字）を落とす
+        f = Open()
+        Guest(f, "10029")
+        Assert.Equal("さとう　はなこ", Txt(f, "txt_Simei"))
     End Sub
 
     <Fact>
