@@ -381,9 +381,10 @@ Partial Public Class frm_21_Rental
                     Me.m_tblRental_Kanendo.Rows.Add(New Object() {CStr(READER("書名")), CDbl(READER("登録番号")), CStr(READER("貸出年月日")), CStr(READER("返却予定日")), CStr(READER("貸出フラグ")), READER("返却日").ToString(), CStr(READER("請求番号")), Me.ImagePath + "en.jpg", 0})
                 End If
                 Me.m_tblRental_Kanendo.AcceptChanges()
-                ' Each history row also raises m_iEntai, which already holds the overdue count
-                ' added up in CreateRental_WK1.
-                Me.m_iEntai = Me.m_iEntai + 1
+                ' Each history row not yet returned also raises m_iEntai, which already holds the
+                ' overdue count added up in CreateRental_WK1. A returned row (shown with setting 1
+                ' or 2) is not counted.
+                If IsDBNull(READER("返却日")) Then Me.m_iEntai = Me.m_iEntai + 1
             End While
 
             Return

@@ -239,6 +239,14 @@ Public Class RentalTests
         Assert.Equal("さくねんにかりたままの本があります。かしだせません。", Txt(f, "Mssage"))
         Assert.Equal("100003", CStr(Grid(f).Rows(0)("登録番号")))                   '前年度の貸出も履歴に出て、延滞に数える
         Assert.Equal("2", Txt(f, "txt_KojinEntai"))
+        f.Dispose()
+
+        MainDb.Exec("UPDATE Ｔ＿基本情報 SET 貸出実績表示 = 1")                         '返した本も履歴に出す：前年度に返した本は延滞に数えない
+        MainDb.Exec("/*Kanendo*/ INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日, 返却年月日) VALUES (100002, 1001, 0, @p0, @p1, @p2)", D(-420), D(-413), D(-415))
+        f = Open()
+        Guest(f, "1001")
+        Assert.Equal(1, Grid(f).Select("登録番号 = '100002'").Length)
+        Assert.Equal("2", Txt(f, "txt_KojinEntai"))
     End Sub
 
     Private Sub Press(ByVal f As Form, ByVal button As String)
